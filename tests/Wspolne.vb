@@ -64,3 +64,76 @@ Public Module Watek
     End Sub
 
 End Module
+
+''' <summary>
+''' What a user does in the windows the programs open: picks a file or the Desktop folder in Mono's
+''' file dialogs, sets a value in the settings dialog.
+''' </summary>
+Public Module Uzytkownik
+
+    ''' <summary>
+    ''' The first answer of the list that is not None.
+    ''' </summary>
+    Public Function Kolejno(ByVal ParamArray _Odpowiedzi As Func(Of Form, DialogResult)()) As Func(Of Form, DialogResult)
+        Return Function(_Okno) _Odpowiedzi.Select(Function(o) o(_Okno)).FirstOrDefault(Function(w) w <> DialogResult.None)
+    End Function
+
+    ''' <summary>
+    ''' Types the path into the Open dialog and presses Open; Nothing presses Cancel.
+    ''' </summary>
+    Public Function Wybierz_Plik(ByVal _Sciezka As String) As Func(Of Form, DialogResult)
+        Return Function(_Okno)
+                   If _Okno.Text <> "Open" Then Return DialogResult.None
+                   If _Sciezka Is Nothing Then Return DialogResult.Cancel
+                   _Okno.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = _Sciezka
+                   _Okno.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                   Return DialogResult.None
+               End Function
+    End Function
+
+    ''' <summary>
+    ''' Picks the Desktop folder in the folder dialog and presses OK.
+    ''' </summary>
+    Public Function Wybierz_Pulpit() As Func(Of Form, DialogResult)
+        Return Function(_Okno)
+                   Dim _Drzewo As TreeView = _Okno.Controls.OfType(Of TreeView).FirstOrDefault
+                   If _Okno.Text <> "Browse For Folder" OrElse _Drzewo Is Nothing Then Return DialogResult.None
+                   _Drzewo.SelectedNode = _Drzewo.Nodes(0)
+                   _Okno.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                   Return DialogResult.None
+               End Function
+    End Function
+
+    ''' <summary>
+    ''' Writes a one-sheet .xlsx workbook; the first row is usually the header. Numbers stay numbers.
+    ''' </summary>
+    Public Sub Zapisz_Xlsx(ByVal _Plik As String, ByVal _Arkusz As String, ByVal ParamArray _Wiersze As Object()())
+        Dim _Dane As New Text.StringBuilder
+        For Each _Wiersz As Object() In _Wiersze
+            _Dane.Append("<row>")
+            For Each _Wartosc As Object In _Wiersz
+                If TypeOf _Wartosc Is String Then
+                    _Dane.Append("<c t=""inlineStr""><is><t>" & Security.SecurityElement.Escape(_Wartosc) & "</t></is></c>")
+                Else
+                    _Dane.Append("<c><v>" & Convert.ToString(_Wartosc, Globalization.CultureInfo.InvariantCulture) & "</v></c>")
+                End If
+            Next
+            _Dane.Append("</row>")
+        Next
+        Dim _Czesci As New Dictionary(Of String, String) From {
+            {"[Content_Types].xml", "<Types xmlns=""http://schemas.openxmlformats.org/package/2006/content-types""><Default Extension=""rels"" ContentType=""application/vnd.openxmlformats-package.relationships+xml""/><Default Extension=""xml"" ContentType=""application/xml""/><Override PartName=""/xl/workbook.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml""/><Override PartName=""/xl/worksheets/sheet1.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml""/></Types>"},
+            {"_rels/.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument"" Target=""xl/workbook.xml""/></Relationships>"},
+            {"xl/workbook.xml", "<workbook xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main"" xmlns:r=""http://schemas.openxmlformats.org/officeDocument/2006/relationships""><sheets><sheet name=""" & Security.SecurityElement.Escape(_Arkusz) & """ sheetId=""1"" r:id=""rId1""/></sheets></workbook>"},
+            {"xl/_rels/workbook.xml.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet"" Target=""worksheets/sheet1.xml""/></Relationships>"},
+            {"xl/worksheets/sheet1.xml", "<worksheet xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main""><sheetData>" & _Dane.ToString & "</sheetData></worksheet>"}}
+        IO.File.Delete(_Plik)
+        Using _Zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(_Plik, IO.Compression.ZipArchiveMode.Create)
+            For Each _Czesc In _Czesci
+                Using _Zapis As New IO.StreamWriter(_Zip.CreateEntry(_Czesc.Key).Open())
+                    _Zapis.Write(_Czesc.Value)
+                End Using
+            Next
+        End Using
+    End Sub
+
+End Module

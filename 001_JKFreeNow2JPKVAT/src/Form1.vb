@@ -145,6 +145,7 @@ Public Class Form1
                 Dim ConnStr As String
                 Dim Nazwa_Pliku As String
                 Nazwa_Pliku = OpenFileDialog1.FileName
+                pierwotna_nazwa_Pliku = OpenFileDialog1.SafeFileName
 
                 ' With HDR=YES the first row becomes the column names that Button_Zapisz_Click
                 ' passes to the export.
@@ -206,6 +207,7 @@ Public Class Form1
                 Dim ConnStr As String
                 Dim Nazwa_Pliku As String
                 Nazwa_Pliku = OpenFileDialog1.FileName
+                pierwotna_nazwa_Pliku = OpenFileDialog1.SafeFileName
                 ' The text driver takes the folder as Data Source and the file name as the table,
                 ' so the file name is cut from the path. 65001 is the UTF-8 code page.
                 ConnStr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & _

@@ -318,7 +318,7 @@ Public Module Module_JK_Funkcje
             ' returned whenever the call completes.
             SetProcessWorkingSetSize(objCurrentProcess.Handle.ToInt64, -1, -1)
             Return True
-        Catch e As ExecutionEngineException
+        Catch e As Exception
             Return False
         End Try
     End Function
