@@ -137,3 +137,47 @@ Public Module Uzytkownik
     End Sub
 
 End Module
+
+''' <summary>
+''' The connection settings a user enters in the connection dialog, pointing at the SQL Server
+''' stand-in on this machine (started by .ci/run), and plain SQL for the tests' own data.
+''' </summary>
+Public Module Baza
+
+    Public Const Serwer As String = "127.0.0.1,1433"
+
+    ''' <summary>
+    ''' Writes the connection to the registry as the connection dialog does: the Optima company
+    ''' database (Optima) or the XL company database, SQL login, and the ERP operator.
+    ''' </summary>
+    Public Sub Ustaw_Polaczenie(ByVal _Optima As Boolean, Optional ByVal _Operator As String = "ADMIN", Optional ByVal _Haslo_Operatora As String = "")
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer", Serwer, False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer_Baza_Akronim", "CDN_Firma", False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer_Baza", "ERPXL_Firma", False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer_Baza_Konfiguracja", "CDN_KNF_Konfiguracja", False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer_User", "sa", False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer_Haslo", JK_Bibliotekax_4.Module_JK_Funkcje.JK_Kr("sa", True), False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Serwer_Integrated_Security", "0", False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Nakladka_Operator", _Operator, False)
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Nakladka_Haslo", JK_Bibliotekax_4.Module_JK_Funkcje.JK_Kr(_Haslo_Operatora, True), False)
+        JK_Bibliotekax_4.Module_JK_Tabele._Wspolpraca_Z_Optima = _Optima
+    End Sub
+
+    ''' <summary>
+    ''' Runs SQL on a stand-in database directly (the tests' own data) and returns the first result set.
+    ''' </summary>
+    Public Function SQL(ByVal _Baza As String, ByVal _Tekst As String, ByVal ParamArray _Parametry As Object()) As DataTable
+        Dim _Wynik As New DataTable
+        Using _Polaczenie As New SqlClient.SqlConnection("Data Source=" & Serwer & ";Initial Catalog=" & _Baza & ";User ID=sa;Password=sa"),
+              _Polecenie As New SqlClient.SqlCommand(_Tekst, _Polaczenie)
+            For _I As Integer = 0 To _Parametry.Length - 1
+                _Polecenie.Parameters.AddWithValue("@p" & _I, If(_Parametry(_I), DBNull.Value))
+            Next
+            Using _Adapter As New SqlClient.SqlDataAdapter(_Polecenie)
+                _Adapter.Fill(_Wynik)
+            End Using
+        End Using
+        Return _Wynik
+    End Function
+
+End Module

@@ -47,7 +47,7 @@ Module Module_ZSMOPL_Weryfikacja
             ' The certificate's simple name (CN) becomes the DNS identity expected from the
             ' service.
             Dim spn As String = cert.GetNameInfo(Security.Cryptography.X509Certificates.X509NameType.SimpleName, False)
-            Dim ea = New ServiceModel.EndpointAddress(New Uri(" https://ewa-zsmopl.ezdrowie.gov.pl/cxf/statuskomunikatudmz/"), ServiceModel.EndpointIdentity.CreateDnsIdentity(spn), New ServiceModel.Channels.AddressHeader(-1) {})
+            Dim ea = New ServiceModel.EndpointAddress(New Uri(Rejestr_Odczytaj("Adres usługi statusu komunikatu", False)), ServiceModel.EndpointIdentity.CreateDnsIdentity(spn), New ServiceModel.Channels.AddressHeader(-1) {})
 
             ' Ustawiam poprawnie klienta na podstawie ustawień
             _StatusKomunikatuDMZClient = New StatusKomunikatuDMZClient(smev_12_wsHttpBinding, ea)
