@@ -161,6 +161,7 @@ Public Module Baza
         JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Nakladka_Operator", _Operator, False)
         JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Nakladka_Haslo", JK_Bibliotekax_4.Module_JK_Funkcje.JK_Kr(_Haslo_Operatora, True), False)
         JK_Bibliotekax_4.Module_JK_Tabele._Wspolpraca_Z_Optima = _Optima
+        JK_Bibliotekax_4.Module_JK_Tabele._Czy_Jest_SQL = True
     End Sub
 
     ''' <summary>

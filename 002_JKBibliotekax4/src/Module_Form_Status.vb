@@ -22,9 +22,11 @@ Public Class JK_Form_Status
             Case "#Z" : _Kolor = Color.Green
         End Select
         If _Kolor <> Color.Black Then _Opis = Mid(_Opis, 3)
-        RichTextBox_Opis.SelectionStart = RichTextBox_Opis.TextLength
-        RichTextBox_Opis.SelectionColor = _Kolor
+        Dim _Poczatek As Integer = RichTextBox_Opis.TextLength
         RichTextBox_Opis.AppendText(Format(Now, "HH:mm:ss") & "  " & _Opis & vbNewLine)
+        RichTextBox_Opis.Select(_Poczatek, RichTextBox_Opis.TextLength - _Poczatek)
+        RichTextBox_Opis.SelectionColor = _Kolor
+        RichTextBox_Opis.Select(RichTextBox_Opis.TextLength, 0)
         RichTextBox_Opis.ScrollToCaret()
     End Sub
 
