@@ -40,7 +40,6 @@ Public Class T007_ZSMOPL
 
     <Fact>
     Public Sub Odpowiedz_uslugi_zapisuje_status_i_bledy_komunikatu_przed_bledami_transakcji()
-        Baza.SQL("ERPXL_Firma", "INSERT INTO dbo.JK_ZSMOPL (JK_ZSMOPL_IDWysylki, JK_ZSMOPL_Status) VALUES ('2001', N'WYSŁANY')")
         Dim _Serwer As New Net.HttpListener
         Dim _Port As Integer = New Random().Next(20000, 30000)
         _Serwer.Prefixes.Add("http://127.0.0.1:" & _Port & "/")
@@ -59,7 +58,8 @@ Public Class T007_ZSMOPL
                                     _Kontekst.Response.OutputStream.Write(_Odpowiedz, 0, _Odpowiedz.Length)
                                     _Kontekst.Response.Close()
                                 End Sub, Nothing)
-        Dim _Okna = Uruchom(Sub()
+        Dim _Okna = Z_Oknem(Sub(f)
+                                Baza.SQL("ERPXL_Firma", "INSERT INTO dbo.JK_ZSMOPL (JK_ZSMOPL_IDWysylki, JK_ZSMOPL_Status) VALUES ('2001', N'WYSŁANY')")
                                 Module_ZSMOPL_Weryfikacja._StatusKomunikatuDMZClient = New ZSMOPLService_StatusKomunikatu.StatusKomunikatuDMZClient(New ServiceModel.BasicHttpBinding, New ServiceModel.EndpointAddress("http://127.0.0.1:" & _Port & "/"))
                                 Module_ZSMOPL_Weryfikacja.Weryfikacja_Komunikatu("2001")
                             End Sub)

@@ -11,6 +11,7 @@ Public Class Form_Opcje
     Public Sub New()
         Text = "Konfiguracja"
         ClientSize = New Size(640, 360)
+        MinimumSize = New Size(480, 270)
         StartPosition = FormStartPosition.CenterParent
         DGV_Parametry.Columns.Add("Parametr", "Parametr")
         DGV_Parametry.Columns.Add("Wartosc", "Wartość")

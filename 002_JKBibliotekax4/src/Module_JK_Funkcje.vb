@@ -767,4 +767,16 @@ Public Module Module_JK_Funkcje
         End If
     End Function
 
+    ''' <summary>
+    ''' Zapisuje użycie programu (czas, program, wersja, użytkownik) w pliku Uzycia_Aplikacji.log
+    ''' w katalogu programu; wołane po każdym przebiegu zegara. Błąd zapisu jest pomijany.
+    ''' </summary>
+    Public Sub JK_UploadFile_UzyciaAplikacji_Timer()
+        Try
+            File.AppendAllText(Path.Combine(My.Application.Info.DirectoryPath, "Uzycia_Aplikacji.log"), Format(Now, "yyyy-MM-dd HH:mm:ss") & vbTab & My.Application.Info.AssemblyName &
+                               vbTab & My.Application.Info.Version.ToString & vbTab & Environment.UserName & vbNewLine)
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Module

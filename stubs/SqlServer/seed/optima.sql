@@ -5,9 +5,11 @@ CREATE TABLE CDN.TraNag (TrN_TrNID int IDENTITY(1,1) NOT NULL PRIMARY KEY, TrN_T
   TrN_NumerPelny varchar(30) DEFAULT '', TrN_NumerObcy varchar(30) DEFAULT '', TrN_DataDok datetime NULL, TrN_DataWys datetime NULL,
   TrN_DataOpe datetime NULL, TrN_Bufor smallint DEFAULT 0, TrN_ZwroconoCalaIlosc smallint DEFAULT 0, TrN_FPlId int NULL,
   TrN_MagZrdId int NULL, TrN_OpeModID int NULL, TrN_Opis varchar(1024) DEFAULT '', TrN_PodNazwa1 varchar(255) DEFAULT '',
-  TrN_RazemNetto decimal(15,2) DEFAULT 0)
+  TrN_RazemNetto decimal(15,2) DEFAULT 0, TrN_DDfId int NULL, TrN_NumerNr int DEFAULT 0, TrN_PodId int NULL, TrN_Korekta smallint DEFAULT 0,
+  TrN_OryginalId int NULL)
 CREATE TABLE CDN.TraElem (TrE_TrEID int IDENTITY(1,1) NOT NULL PRIMARY KEY, TrE_TrNId int NOT NULL, TrE_TwrId int NOT NULL, TrE_MagId int NULL,
-  TrE_Ilosc decimal(15,4) DEFAULT 0, TrE_IloscJM decimal(15,4) DEFAULT 0)
+  TrE_Ilosc decimal(15,4) DEFAULT 0, TrE_IloscJM decimal(15,4) DEFAULT 0, TrE_JM varchar(20) NULL, TrE_TwrOpis varchar(1024) DEFAULT '',
+  TrE_Cena decimal(15,4) DEFAULT 0, TrE_WartoscNetto decimal(15,2) DEFAULT 0)
 CREATE TABLE CDN.TraSElem (TrS_TrSID int IDENTITY(1,1) NOT NULL PRIMARY KEY, TrS_TrEID int NOT NULL, TrS_TrSIdDost int NULL, TrS_TrEIdWydania int DEFAULT 0,
   TrS_TwrId int NULL, TrS_MagId int NULL, TrS_Rodzaj int DEFAULT 0, TrS_DataOpe datetime NULL, TrS_Ilosc decimal(15,4) DEFAULT 0,
   TrS_Wartosc decimal(15,2) DEFAULT 0)
