@@ -43,9 +43,9 @@ Public Class Form_Komunikat_Module
     ''' <param name="_Szerokosc">Szerokość okna; -1 domyślna.</param>
     Public Shared Function JK_Komunikat(ByVal _Tlo_Okna As _Tlo,
                                         ByVal _Ikona_Okna As _Ikona,
-                                        ByVal _Tytul As String,
-                                        ByVal _Tekst As String,
-                                        ByVal _Przycisk1 As String,
+                                        Optional ByVal _Tytul As String = "",
+                                        Optional ByVal _Tekst As String = "",
+                                        Optional ByVal _Przycisk1 As String = "",
                                         Optional ByVal _Przycisk1_Ikona As _Button_Ikona = _Button_Ikona.OK,
                                         Optional ByVal _Przycisk2 As String = "",
                                         Optional ByVal _Przycisk2_Ikona As _Button_Ikona = _Button_Ikona.Brak,

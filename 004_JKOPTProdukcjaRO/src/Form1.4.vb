@@ -273,7 +273,7 @@ Partial Public Class Form1
                                             ' count added to 1800-12-28, so "3" becomes
                                             ' 1800-12-31. Non-numeric text makes DateAdd throw,
                                             ' and the Try around this row catches it.
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha1_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha1_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -281,7 +281,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha2_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha2_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha2_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha2_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -289,7 +289,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha3_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha3_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha3_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha3_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -297,7 +297,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha4_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha4_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha4_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha4_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -305,7 +305,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha5_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha5_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha5_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha5_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -313,7 +313,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha6_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha6_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha6_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha6_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -321,7 +321,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha7_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha7_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha7_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha7_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -329,7 +329,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha8_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha8_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha8_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha8_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -337,7 +337,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha9_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha9_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha9_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha9_Wartosc = Wier("TwA_WartoscTxt").ToString
@@ -345,7 +345,7 @@ Partial Public Class Form1
                                     End If
                                     If Dostawa_Wyrobu.Cecha10_DeAId = Wier("DeA_DeAId") Then
                                         If Dostawa_Wyrobu.Cecha10_Format = 4 Then
-                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), "1800-12-28")
+                                            Dim cecha_Data As Date = DateAdd(DateInterval.Day, Wier("TwA_WartoscTxt"), #12/28/1800#)
                                             Dostawa_Wyrobu.Cecha10_Wartosc = cecha_Data
                                         Else
                                             Dostawa_Wyrobu.Cecha10_Wartosc = Wier("TwA_WartoscTxt").ToString
