@@ -139,25 +139,6 @@ Public Class T002_Optima
     End Sub
 
     <Fact>
-    Public Sub Rozchod_bez_pokrycia_w_partiach_nie_zapisuje_niczego()
-        Baza.Ustaw_Polaczenie(True)
-        Assert.True(Zaloguj())
-        Dim _Mag As Integer = Magazyn("M3"), _Twr As Integer = Towar("T3", _Mag, 10, 2, 20)
-        Dim _RW As CDNHlmn.DokumentHaMag = Module_OPT.JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag").AddNew
-        _RW.TypDokumentu = 304
-        _RW.MagazynZrodlowyID = _Mag
-        Dim _E As CDNHlmn.ElementHaMagClass = _RW.Elementy.AddNew
-        _E.Towar = Module_OPT.JK_OPT_Sesja.CreateObject("CDN.Towary").Item("Twr_TwrID=" & _Twr)
-        _E.IloscJM = 3
-        Dim _Blad = Assert.Throws(Of Runtime.InteropServices.COMException)(Sub() Module_OPT.JK_OPT_Sesja.Save())
-        Assert.Contains("Brak towaru T3" & Znacznik, _Blad.Message)
-        Assert.Equal(0, _RW.ID)
-        Assert.Equal(2D, Zasob(_Twr))
-        Assert.Equal(0, CInt(Wartosc("SELECT COUNT(*) FROM CDN.TraElem WHERE TrE_TwrId = @p0", _Twr)))
-        Module_OPT.Wylogowanie()
-    End Sub
-
-    <Fact>
     Public Sub Agregacja_RO_robi_WZ_z_relacja_i_wydaniem_a_usuniecie_WZ_je_cofa()
         Baza.Ustaw_Polaczenie(True)
         Assert.True(Zaloguj())

@@ -73,7 +73,7 @@ Partial Class Form1
         Me.DTP_Dzien.Checked = False
         Me.DTP_Dzien.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.DTP_Dzien.ShowCheckBox = True
-        Me.DTP_Dzien.Size = New System.Drawing.Size(120, 20)
+        Me.DTP_Dzien.Size = New System.Drawing.Size(130, 20)
         '
         'Timer_Czuwanie
         '
