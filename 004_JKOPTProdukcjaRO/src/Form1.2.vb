@@ -179,9 +179,9 @@ Partial Public Class Form1
 
         For Each dgv As DataGridViewRow In DGV_UZ.Rows
             ' InStr returns 0 when the text is absent. An empty filter returns 1, so every row
-            ' stays visible. A row is hidden only when the text is in neither the first nor the
-            ' second column.
-            i = InStr(dgv.Cells(0).Value.ToString.ToUpper, TextBox_UZ_Filtruj.Text.Trim.ToUpper) + InStr(dgv.Cells(1).Value.ToString.ToUpper, TextBox_UZ_Filtruj.Text.Trim.ToUpper)
+            ' stays visible. A row is hidden only when the text is in neither the document number
+            ' nor the name.
+            i = InStr(dgv.Cells("DGV_UZ_NumerPelny").Value.ToString.ToUpper, TextBox_UZ_Filtruj.Text.Trim.ToUpper) + InStr(dgv.Cells("DGV_UZ_Nazwa").Value.ToString.ToUpper, TextBox_UZ_Filtruj.Text.Trim.ToUpper)
 
             If i = 0 Then ' jak nie ma w wierszu 
                 dgv.Visible = False

@@ -237,6 +237,8 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub DGV_Dostawy_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles DGV_Dostawy.DataBindingComplete
         For Each Row As DataGridViewRow In DGV_Dostawy.Rows
+            ' Bound rows raise no RowsAdded under Mono, so each row takes its setting value here.
+            DGV_Dostawy_RowsAdded(sender, New DataGridViewRowsAddedEventArgs(Row.Index, 1))
             ' A DBNull value gives an empty string here, so deliveries with no value are marked
             ' red as well.
             If Row.Cells("DGV_Dostawy_Wartosc").Value.ToString.Trim = "" Then

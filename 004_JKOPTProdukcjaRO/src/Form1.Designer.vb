@@ -922,7 +922,7 @@ Partial Class Form1
         DataGridViewCellStyle17.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.DGV_Cechy.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle17
         Me.DGV_Cechy.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.DGV_Cechy.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DGV_Cechy_ID, Me.DGV_Cechy_IloscDoPobrania})
+        Me.DGV_Cechy.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DGV_Cechy_IloscDoPobrania})
         DataGridViewCellStyle18.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle18.BackColor = System.Drawing.Color.LightGray
         DataGridViewCellStyle18.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
