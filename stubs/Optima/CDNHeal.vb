@@ -6,44 +6,61 @@ Imports System.Runtime.InteropServices
 
 Namespace CDNHeal
 
-    Public Class DefinicjaDokumentu
+    ''' <summary>
+    ''' An object found by a collection: the database row it stands for.
+    ''' </summary>
+    Public Class Obiekt_Wiersza
         Friend Wiersz As DataRow
+    End Class
+
+    ''' <summary>
+    ''' A collection of the session: Item(filter) gives the first row of its table matching the filter.
+    ''' </summary>
+    Public MustInherit Class Kolekcja(Of T As {Obiekt_Wiersza, New})
+        Implements CDNBase.IObiektSesji
+
+        Private ReadOnly Tabela As String
+
+        Protected Sub New(ByVal _Tabela As String)
+            Tabela = _Tabela
+        End Sub
+
+        Friend Property Sesja As CDNBase.AdoSession Implements CDNBase.IObiektSesji.Sesja
+
+        Default Public ReadOnly Property Item(ByVal _Filtr As String) As T
+            Get
+                Return New T With {.Wiersz = Sesja.Wiersz(Tabela, _Filtr)}
+            End Get
+        End Property
+
+    End Class
+
+    Public Class DefinicjaDokumentu
+        Inherits Obiekt_Wiersza
     End Class
 
     <ProgId("CDN.DefinicjeDokumentow")>
     Public Class DefinicjeDokumentow
-        Implements CDNBase.IObiektSesji
-
-        Friend Property Sesja As CDNBase.AdoSession Implements CDNBase.IObiektSesji.Sesja
-
-        Default Public ReadOnly Property Item(ByVal _Filtr As String) As DefinicjaDokumentu
-            Get
-                Return New DefinicjaDokumentu With {.Wiersz = Sesja.Wiersz("CDN.DefinicjeDokumentow", _Filtr)}
-            End Get
-        End Property
-
+        Inherits Kolekcja(Of DefinicjaDokumentu)
+        Public Sub New()
+            MyBase.New("CDN.DefinicjeDokumentow")
+        End Sub
     End Class
 
     Public Class Kontrahent
-        Friend Wiersz As DataRow
+        Inherits Obiekt_Wiersza
     End Class
 
     <ProgId("CDN.Kontrahenci")>
     Public Class Kontrahenci
-        Implements CDNBase.IObiektSesji
-
-        Friend Property Sesja As CDNBase.AdoSession Implements CDNBase.IObiektSesji.Sesja
-
-        Default Public ReadOnly Property Item(ByVal _Filtr As String) As Kontrahent
-            Get
-                Return New Kontrahent With {.Wiersz = Sesja.Wiersz("CDN.Kontrahenci", _Filtr)}
-            End Get
-        End Property
-
+        Inherits Kolekcja(Of Kontrahent)
+        Public Sub New()
+            MyBase.New("CDN.Kontrahenci")
+        End Sub
     End Class
 
     Public Class MagazynClass
-        Friend Wiersz As DataRow
+        Inherits Obiekt_Wiersza
 
         Public ReadOnly Property ID As Integer
             Get
@@ -55,34 +72,22 @@ Namespace CDNHeal
 
     <ProgId("CDN.Magazyny")>
     Public Class Magazyny
-        Implements CDNBase.IObiektSesji
-
-        Friend Property Sesja As CDNBase.AdoSession Implements CDNBase.IObiektSesji.Sesja
-
-        Default Public ReadOnly Property Item(ByVal _Filtr As String) As MagazynClass
-            Get
-                Return New MagazynClass With {.Wiersz = Sesja.Wiersz("CDN.Magazyny", _Filtr)}
-            End Get
-        End Property
-
+        Inherits Kolekcja(Of MagazynClass)
+        Public Sub New()
+            MyBase.New("CDN.Magazyny")
+        End Sub
     End Class
 
     Public Class Towar
-        Friend Wiersz As DataRow
+        Inherits Obiekt_Wiersza
     End Class
 
     <ProgId("CDN.Towary")>
     Public Class Towary
-        Implements CDNBase.IObiektSesji
-
-        Friend Property Sesja As CDNBase.AdoSession Implements CDNBase.IObiektSesji.Sesja
-
-        Default Public ReadOnly Property Item(ByVal _Filtr As String) As Towar
-            Get
-                Return New Towar With {.Wiersz = Sesja.Wiersz("CDN.Towary", _Filtr)}
-            End Get
-        End Property
-
+        Inherits Kolekcja(Of Towar)
+        Public Sub New()
+            MyBase.New("CDN.Towary")
+        End Sub
     End Class
 
 End Namespace
