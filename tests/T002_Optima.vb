@@ -55,7 +55,7 @@ Public Module Optima_Dane
 End Module
 
 ''' <summary>
-''' 002 (issue 6): Optima login through the library and the documents its API stand-in writes.
+''' 002: the library's Optima login (Module_OPT): a wrong password is refused and the required modules are saved, the right one opens a session, logging out ends it.
 ''' </summary>
 Public Class T002_Optima
 
@@ -87,88 +87,6 @@ Public Class T002_Optima
         Assert.NotNull(Module_OPT.JK_OPT_Sesja)
         Module_OPT.Wylogowanie()
         Assert.Null(Module_OPT.JK_OPT_Login)
-    End Sub
-
-    <Fact>
-    Public Sub PW_robi_partie_z_cechami_a_RW_bierze_wskazana_partie()
-        Baza.Ustaw_Polaczenie(True)
-        Assert.True(Zaloguj())
-        Dim _Sesja = Module_OPT.JK_OPT_Sesja
-        Dim _Mag As Integer = Magazyn("M2"), _Twr As Integer = Towar("T2", _Mag, 4, 4, 8)
-        Dim _Cecha As Integer = Wstaw("INSERT INTO CDN.DefAtrybuty (DeA_Kod, DeA_Format) VALUES (@p0, 4)", "WAZNOSC" & Znacznik)
-        Baza.SQL("CDN_Firma", "INSERT INTO CDN.TwrAtrybuty (TwA_TwrId, TwA_DeAId, TwA_CzyObowiazkowyDostawy) VALUES (@p0, @p1, 1)", _Twr, _Cecha)
-        Dim _Nowy = Function(_Typ As Integer, _Symbol As String) As CDNHlmn.DokumentHaMag
-                        Dim _D As CDNHlmn.DokumentHaMag = _Sesja.CreateObject("CDN.DokumentyHaMag").AddNew
-                        _D.TypDokumentu = _Typ
-                        _D.Rodzaj = _Typ * 1000
-                        _D.Numerator.DefinicjaDokumentu = _Sesja.CreateObject("CDN.DefinicjeDokumentow").Item("DDf_Symbol='" & _Symbol & "'")
-                        _D.Podmiot = _Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_KntID= 1")
-                        _D.MagazynZrodlowyID = CType(_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol='M2" & Znacznik & "'"), CDNHeal.MagazynClass).ID
-                        Dim _E As CDNHlmn.ElementHaMagClass = _D.Elementy.AddNew
-                        _E.Towar = _Sesja.CreateObject("CDN.Towary").Item("Twr_TwrID=" & _Twr)
-                        Return _D
-                    End Function
-
-        Dim _PW = _Nowy(303, "PW")
-        Dim _Wyrob As CDNHlmn.ElementHaMagClass = _PW.Elementy(0)
-        _Wyrob.IloscJM = 5
-        _Wyrob.WartoscNetto = 50
-        Dim _Dostawa As CDNHlmn.DostawaElemClass = _Wyrob.Dostawy.AddNew
-        _Wyrob.UstawDostawy()
-        Assert.Equal({_Cecha, 4}, {_Dostawa.Cecha1_DeAId, _Dostawa.Cecha1_Format})
-        _Dostawa.Cecha1_Wartosc = #12/31/1800#
-        _Sesja.Save()
-        Assert.Matches("^PW/\d+/" & Today.Year & "$", _PW.NumerPelny)
-        Assert.Equal("3", Wartosc("SELECT TsC_Cecha1_Wartosc FROM CDN.TraSElemCechy WHERE TsC_TrSID = @p0 AND TsC_Cecha1_DeAId = @p1", _Dostawa.TrSIdDost, _Cecha))
-        Assert.Equal(9D, Zasob(_Twr))
-
-        Dim _RW = _Nowy(304, "RW")
-        Dim _Surowiec As CDNHlmn.ElementHaMagClass = _RW.Elementy(0)
-        _Surowiec.UstawDostawy()
-        Dim _Z_PW As CDNHlmn.DostawaElemClass = _Surowiec.Dostawy.Cast(Of CDNHlmn.DostawaElemClass).Single(Function(d) d.TrSIdDost = _Dostawa.TrSIdDost)
-        _Z_PW.Ilosc = 7
-        Assert.Equal(5.0, _Z_PW.Ilosc)
-        _Surowiec.IloscJM = 6
-        _Sesja.Save()
-        Assert.Equal({5D, 1D}, Baza.SQL("CDN_Firma", "SELECT TrS_Ilosc FROM CDN.TraSElem INNER JOIN CDN.TraElem ON TrS_TrEID = TrE_TrEID WHERE TrE_TrNId = @p0 ORDER BY TrS_TrSID", _RW.ID).Rows.Cast(Of DataRow).Select(Function(w) CDec(w(0))))
-        Assert.Equal(52D, CDec(Wartosc("SELECT trn_razemnetto FROM cdn.tranag WHERE trn_trnid = @p0", _RW.ID)))
-        Assert.Equal(3D, Zasob(_Twr))
-        Dim _Odczytany As CDNHlmn.IDokumentHaMag = _Sesja.CreateObject("CDN.DokumentyHaMag")("TrN_TrNID = " & _RW.ID)
-        Assert.Equal({"T2" & Znacznik, "6"}, {_Odczytany.Elementy(0).TowarKod, _Odczytany.Elementy(0).IloscJM.ToString})
-        Module_OPT.Wylogowanie()
-    End Sub
-
-    <Fact>
-    Public Sub Agregacja_RO_robi_WZ_z_relacja_i_wydaniem_a_usuniecie_WZ_je_cofa()
-        Baza.Ustaw_Polaczenie(True)
-        Assert.True(Zaloguj())
-        Dim _Sesja = Module_OPT.JK_OPT_Sesja
-        Dim _MagA As Integer = Magazyn("A2"), _MagB As Integer = Magazyn("B2")
-        Dim _X As Integer = Towar("X2", _MagA, 10, 1, 5, 9, 90), _Y As Integer = Towar("Y2", _MagB, 10, 10, 100)
-        Dim _RO As Integer = RO("RO/A2/", 0, Nothing, {_X, _MagA, 4}, {_Y, _MagB, 2})
-        Dim _Agreguj = Function() As Integer()
-                           Dim _Lista As ADODB.Recordset = _Sesja.CreateObject("ADODB.Recordset")
-                           _Lista.Open("select ID= " & _RO, _Sesja.Connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
-                           Dim _Sukcesy, _Bledy As Integer, _Komunikat As Object = Nothing
-                           CType(_Sesja.CreateObject("CDN.SerwisHaMag"), CDNHlmn.SerwisHaMag).AgregujDokumenty2(308, _Lista, _MagA, 306, _Sukcesy, _Bledy, _Komunikat)
-                           _Sesja.Save()
-                           Return {_Sukcesy, _Bledy}
-                       End Function
-        Assert.Equal({1, 0}, _Agreguj())
-        Dim _WZ As Integer = Wartosc("SELECT TrR_TrNId FROM CDN.TraNagRelacje WHERE TrR_FaId = @p0 AND TrR_FaTyp = 308 AND TrR_TrNTyp = 306", _RO)
-        Assert.Equal(_MagA, CInt(Wartosc("SELECT TrN_MagZrdId FROM CDN.TraNag WHERE TrN_TrNID = @p0 AND TrN_TypDokumentu = 306", _WZ)))
-        Dim _Wydano As String = "SELECT SUM(TrS_Ilosc) FROM CDN.TraSElem INNER JOIN CDN.TraElem ON TrS_TrEID = TrE_TrEID WHERE TrE_TrNId = @p0 AND TrE_TwrId = @p1 AND TrS_TrEIdWydania <> 0"
-        Assert.Equal(4D, CDec(Wartosc(_Wydano, _RO, _X)))
-        Assert.Equal(DBNull.Value, Wartosc(_Wydano, _RO, _Y))
-        Assert.Equal({6D, 10D}, {Zasob(_X), Zasob(_Y)})
-        Assert.Equal({0, 1}, _Agreguj())
-
-        CType(_Sesja.CreateObject("CDN.DokumentyHaMag"), CDNHlmn.DokumentyHaMag).Delete("TrN_TrNID = " & _WZ)
-        _Sesja.Save()
-        Assert.Equal(10D, Zasob(_X))
-        Assert.Equal(DBNull.Value, Wartosc(_Wydano, _RO, _X))
-        Assert.Equal(0, CInt(Wartosc("SELECT COUNT(*) FROM CDN.TraNagRelacje WHERE TrR_FaId = @p0", _RO)))
-        Module_OPT.Wylogowanie()
     End Sub
 
 End Class

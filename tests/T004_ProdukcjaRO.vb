@@ -4,7 +4,7 @@ Imports JK_Bibliotekax_4
 Imports JK_OPT_Produkcja_RO
 
 ''' <summary>
-''' 004 (issue 8): RO orders for products with their recipes, generating RW and PW per checked order.
+''' 004: RO orders for products with their recipes, generating RW and PW per checked order.
 ''' </summary>
 Public Class T004_ProdukcjaRO
 
