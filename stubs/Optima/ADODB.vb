@@ -1,6 +1,6 @@
 ' Stand-in for the ADO library (ADODB interop) as Optima's callers use it, for this project's runs
 ' and tests: a recordset opened with a query on a session's connection; the stand-in's own objects
-' (SerwisHaMag, DokumentHaMag.DodajRelacje) read the document IDs from it.
+' (SerwisHaMag, DokumentHaMag.DodajRelacje) read the document IDs from it; Close lets its rows go.
 Namespace ADODB
 
     Public Enum CursorTypeEnum
@@ -28,6 +28,13 @@ Namespace ADODB
             Using _P As New CDNBase.Polecenia(CType(_Polaczenie, Connection).Polaczenie, False)
                 Tabela = _P.Tabela(_Zrodlo.ToString)
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' Closes the recordset: its rows are let go.
+        ''' </summary>
+        Public Sub Close()
+            Tabela = New DataTable
         End Sub
 
         ''' <summary>
