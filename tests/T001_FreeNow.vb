@@ -13,11 +13,12 @@ Public Class T001_FreeNow
     Public Sub New()
         IO.Directory.CreateDirectory(Katalog)
         JK_Rejestry.Rejestr_Zapisz("Obsługa plików <CSV/XLS>", "CSV", False)
+        JK_Rejestry.Rejestr_Zapisz("CSV rozdzielane znakiem", ",", False)
     End Sub
 
     Private Function Plik_CSV(ByVal ParamArray _Wiersze As String()) As String
         Dim _Plik As String = IO.Path.Combine(Katalog, "eksport [03].csv")
-        IO.File.WriteAllText(_Plik, Naglowek & vbCrLf & String.Join(vbCrLf, _Wiersze), New Text.UTF8Encoding(True))
+        IO.File.WriteAllText(_Plik, Naglowek.Replace(",", JK_Rejestry.Rejestr_Odczytaj("CSV rozdzielane znakiem", False)) & vbCrLf & String.Join(vbCrLf, _Wiersze), New Text.UTF8Encoding(True))
         Return _Plik
     End Function
 
@@ -45,15 +46,22 @@ Public Class T001_FreeNow
     Public Sub Wczytaj_CSV_pokazuje_wiersze_w_kolumnach_formatki()
         Dim _Plik As String = Plik_CSV("FN/1,2024-03-02 10:15,Jan,Żak,""Kraków, Długa 1"",100.00,23.00", "FN/2,2024-03-05,Anna,Nowak,,50.00,4.00")
         Dim _Przycisk As String = "", _Komorki As New List(Of String)
-        Z_Oknem(Sub(f)
-                    f.Button_Wczytaj.PerformClick()
-                    _Przycisk = f.Button_Zapisz.Text & "|" & f.Button_Zapisz.Enabled
-                    For Each _Kolumna As String In {"DGV_Dok_NumerPelny", "DGV_Dok_LastName", "DGV_Dok_Netto"}
-                        _Komorki.Add(f.DGV_Dok.Rows(0).Cells(_Kolumna).Value.ToString)
-                    Next
-                End Sub, Wybierz_Plik(_Plik))
+        Dim _Wczytaj As Action(Of Form1) = Sub(f)
+                                               f.Button_Wczytaj.PerformClick()
+                                               _Przycisk = f.Button_Zapisz.Text & "|" & f.Button_Zapisz.Enabled
+                                               For Each _Kolumna As String In {"DGV_Dok_NumerPelny", "DGV_Dok_LastName", "DGV_Dok_Netto"}
+                                                   _Komorki.Add(f.DGV_Dok.Rows(0).Cells(_Kolumna).Value.ToString)
+                                               Next
+                                           End Sub
+        Z_Oknem(_Wczytaj, Wybierz_Plik(_Plik))
         Assert.Equal("Rozpocznij import, liczba faktur + paragonów: 2|True", _Przycisk)
         Assert.Equal({"FN/1", "Żak", "100.00"}, _Komorki)
+        ' The separator setting: fields split on a semicolon.
+        JK_Rejestry.Rejestr_Zapisz("CSV rozdzielane znakiem", ";", False)
+        _Plik = Plik_CSV("FN/3;2024-03-04;Ewa;Lis;Gdańsk, Morska 2;10,50;2,42")
+        _Komorki.Clear()
+        Z_Oknem(_Wczytaj, Wybierz_Plik(_Plik))
+        Assert.Equal({"FN/3", "Lis", "10,50"}, _Komorki)
     End Sub
 
     <Fact>

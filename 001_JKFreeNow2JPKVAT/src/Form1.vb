@@ -155,18 +155,19 @@ Public Class Form1
                 strSQL = "SELECT * FROM [Sheet1$]"
 
 
-                Dim Conn As New System.Data.OleDb.OleDbConnection(ConnStr)
-                Conn.Open()
-                Dim Cmd As New System.Data.OleDb.OleDbCommand(strSQL, Conn)
-                Dim Dap As New System.Data.OleDb.OleDbDataAdapter(Cmd)
+                Using Conn As New System.Data.OleDb.OleDbConnection(ConnStr)
+                    Conn.Open()
+                    Dim Cmd As New System.Data.OleDb.OleDbCommand(strSQL, Conn)
+                    Dim Dap As New System.Data.OleDb.OleDbDataAdapter(Cmd)
 
-                'Wypełnienie DataTabeli danymi
-                Dap.Fill(_DataTable)
+                    'Wypełnienie DataTabeli danymi
+                    Dap.Fill(_DataTable)
 
-                Dap.Dispose()
-                Cmd.Dispose()
-                Conn.Close()
-                Conn.Dispose()
+                    Dap.Dispose()
+                    Cmd.Dispose()
+                    Conn.Close()
+                    Conn.Dispose()
+                End Using
                 Button_Zapisz.Text = "Rozpocznij import, liczba faktur + paragonów: " & _DataTable.Rows.Count
                 Button_Zapisz.Refresh()
                 Button_Zapisz.Enabled = True
@@ -209,25 +210,27 @@ Public Class Form1
                 Nazwa_Pliku = OpenFileDialog1.FileName
                 pierwotna_nazwa_Pliku = OpenFileDialog1.SafeFileName
                 ' The text driver takes the folder as Data Source and the file name as the table,
-                ' so the file name is cut from the path. 65001 is the UTF-8 code page.
+                ' so the file name is cut from the path. The fields are split on the "CSV
+                ' rozdzielane znakiem" setting. 65001 is the UTF-8 code page.
                 ConnStr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & _
-                                         Nazwa_Pliku.Replace(OpenFileDialog1.SafeFileName(), "") & ";Extended Properties=""Text;HDR=Yes;IMEX=1;FORMAT=CSVDelimited;CharacterSet=65001"""
+                                         Nazwa_Pliku.Replace(OpenFileDialog1.SafeFileName(), "") & ";Extended Properties=""Text;HDR=Yes;IMEX=1;FMT=Delimited(" & CSV_rozdzielane_znakiem & ");CharacterSet=65001"""
                 ' A "]" inside a bracketed name must be doubled.
                 strSQL = "SELECT  * FROM [" & OpenFileDialog1.SafeFileName().Replace("]", "]]") & "] "
 
 
-                Dim Conn As New OleDb.OleDbConnection(ConnStr)
-                Conn.Open()
-                Dim Cmd As New OleDb.OleDbCommand(strSQL, Conn)
-                Dim Dap As New OleDb.OleDbDataAdapter(Cmd)
+                Using Conn As New OleDb.OleDbConnection(ConnStr)
+                    Conn.Open()
+                    Dim Cmd As New OleDb.OleDbCommand(strSQL, Conn)
+                    Dim Dap As New OleDb.OleDbDataAdapter(Cmd)
 
-                'Wypełnienie DataTabeli danymi
-                Dap.Fill(_DataTable)
+                    'Wypełnienie DataTabeli danymi
+                    Dap.Fill(_DataTable)
 
-                Dap.Dispose()
-                Cmd.Dispose()
-                Conn.Close()
-                Conn.Dispose()
+                    Dap.Dispose()
+                    Cmd.Dispose()
+                    Conn.Close()
+                    Conn.Dispose()
+                End Using
                 Button_Zapisz.Text = "Rozpocznij import, liczba faktur + paragonów: " & _DataTable.Rows.Count
                 Button_Zapisz.Refresh()
                 ' Export stays disabled unless the fill succeeded.

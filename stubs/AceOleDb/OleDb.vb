@@ -2,7 +2,8 @@
 ' Mono lacks ("OleDb is not implemented"). Compiled into the programs that read sheets when not
 ' building on Windows: a type in the program's own source wins over the framework's, so no call
 ' changes. Only the members the programs call. Excel files are read through ExcelDataReader; CSV
-' files as the ACE text driver reads them (first row = header, FORMAT=CSVDelimited, CharacterSet).
+' files as the ACE text driver reads them (first row = header, FORMAT=CSVDelimited or
+' FMT=Delimited(x) for another separator, CharacterSet).
 ' Queries: SELECT [TOP n] * FROM [Sheet$ | file] [WHERE RTRIM(LTRIM([col])) <> '' OR/AND ...].
 Imports System.Data.Common
 Imports System.IO
@@ -155,6 +156,8 @@ Namespace Global.System.Data.OleDb
         Private Function Czytaj_CSV(ByVal _Nazwa_Pliku As String) As List(Of Object())
             Dim _Kodowanie As Encoding = Encoding.GetEncoding(CInt(Polecenie.Polaczenie.Wlasciwosc("CharacterSet", "1250")))
             Dim _Tekst As String = File.ReadAllText(Path.Combine(Polecenie.Polaczenie.Zrodlo, _Nazwa_Pliku), _Kodowanie)
+            Dim _Znak_Podzialu As Match = Regex.Match(Polecenie.Polaczenie.Wlasciwosci, "FMT\s*=\s*Delimited\((.)\)", RegexOptions.IgnoreCase)
+            Dim _Separator As Char = If(_Znak_Podzialu.Success, _Znak_Podzialu.Groups(1).Value(0), ","c)
             Dim _Wiersze As New List(Of Object())
             Dim _Wiersz As New List(Of Object)
             Dim _Pole As New StringBuilder
@@ -173,10 +176,10 @@ Namespace Global.System.Data.OleDb
                     End If
                 ElseIf _Znak = """"c Then
                     _Cudzyslow = True
-                ElseIf _Znak = ","c OrElse _Znak = vbLf OrElse _Znak = vbCr Then
+                ElseIf _Znak = _Separator OrElse _Znak = vbLf OrElse _Znak = vbCr Then
                     _Wiersz.Add(If(_Pole.Length = 0, Nothing, _Pole.ToString))
                     _Pole.Clear()
-                    If _Znak <> ","c Then
+                    If _Znak <> _Separator Then
                         If _Znak = vbCr AndAlso _I + 1 < _Tekst.Length AndAlso _Tekst(_I + 1) = vbLf Then _I += 1
                         _Wiersze.Add(_Wiersz.ToArray)
                         _Wiersz.Clear()
