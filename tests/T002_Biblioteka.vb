@@ -61,7 +61,7 @@ Public Class T002_Biblioteka
         Assert.Equal("PL1234567890", JK_NIP_usun_znaki("PL 123-456-78-90"))
         Assert.Equal("DE123456789", JK_NIP_usun_znaki("DE123456789"))
         Assert.Equal("123456789", JK_NIP_usun_znaki("XX123456789"))
-        Assert.Equal("123", JK_NIP_usun_znaki("pl123"))
+        Assert.Equal("PL123", JK_NIP_usun_znaki("pl123"))
         Assert.Equal("", JK_NIP_usun_znaki(Nothing))
     End Sub
 
@@ -98,6 +98,43 @@ Public Class T002_Biblioteka
         JK_Powiedz_Co(IO.File.ReadAllBytes(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Rozpoczynam.wav")), True)
         JK_Powiedz_Co(IO.File.ReadAllBytes(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Rozpoczynam.wav")), False)
         Assert.True(_Czas.Elapsed.TotalSeconds < 10)
+    End Sub
+
+    ''' <summary>
+    ''' The JPK_VAT writer as a program calls it: the seller's name comes from the first row, and a
+    ''' row it cannot write (a wrong date, a net of zero) stops the export, leaves no file and
+    ''' gives the form back.
+    ''' </summary>
+    <Fact>
+    Public Sub JPK_sprzedawca_z_pierwszego_wiersza_a_zly_wiersz_przerywa_eksport_bez_pliku()
+        Dim _Pulpit As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        IO.Directory.CreateDirectory(_Pulpit)
+        For Each _Stary As String In IO.Directory.GetFiles(_Pulpit, "Plik jpk eksport dnia *.xml") : IO.File.Delete(_Stary) : Next
+        Dim _Tabela As New DataTable
+        For Each _Kolumna As String In {"Sprzedawca", "Nr", "Data", "Netto", "Vat"} : _Tabela.Columns.Add(_Kolumna) : Next
+        _Tabela.Rows.Add("Firma X", "F/1", "2024-03-02", "100", "23")
+        Dim _Wlaczona As Boolean
+        Dim _Zapisz = Function() Uruchom(Sub()
+                                             Using f As New Form
+                                                 f.Show()
+                                                 JK_Zapisz_PLIK_JPK_VAT3(f, "2024-03-01", "2024-03-31", "jpk", _Tabela, "Sprzedawca", "Nr", "Data", "Netto", "Vat", "")
+                                                 _Wlaczona = f.Enabled
+                                             End Using
+                                         End Sub, Wybierz_Pulpit())
+        _Zapisz()
+        Dim _Plik As String = IO.Directory.GetFiles(_Pulpit, "Plik jpk eksport dnia *.xml").Single
+        Dim tns As XNamespace = "http://jpk.mf.gov.pl/wzor/2017/11/13/1113/"
+        Assert.Equal("Firma X", XDocument.Load(_Plik).Root.Element(tns + "Podmiot1").Element(tns + "PelnaNazwa").Value)
+        IO.File.Delete(_Plik)
+        For Each _Zly As String() In {New String() {"zła data", "100", "23"}, New String() {"2024-03-03", "0", "0"}}
+            _Tabela.Rows.Add("Firma X", "F/2", _Zly(0), _Zly(1), _Zly(2))
+            Dim _Okna As List(Of String) = _Zapisz()
+            Assert.Empty(IO.Directory.GetFiles(_Pulpit, "Plik jpk eksport dnia *.xml"))
+            Assert.True(_Wlaczona)
+            Assert.Contains(_Okna, Function(t) t.Contains("Przerywam pracę!"))
+            Assert.DoesNotContain(_Okna, Function(t) t.Contains("Zakończono eksport"))
+            _Tabela.Rows.RemoveAt(1)
+        Next
     End Sub
 
 End Class

@@ -62,9 +62,9 @@ Public Module Module_JK_Funkcje
         Dim jk_Progres As New JK_Progres
         Dim _Nazwa_Sprzedawcy As String = ""
         Try
-            ' The seller name comes from the second row (index 1). With fewer than two rows, or no
-            ' such column, the argument itself is used, so a caller may pass the name directly.
-            _Nazwa_Sprzedawcy = _DataTable.Rows(1)(_Pole_NazwaSprzedawcy)
+            ' The seller name comes from the first row. With no rows, or no such column, the
+            ' argument itself is used, so a caller may pass the name directly.
+            _Nazwa_Sprzedawcy = _DataTable.Rows(0)(_Pole_NazwaSprzedawcy)
         Catch ex As Exception
             _Nazwa_Sprzedawcy = _Pole_NazwaSprzedawcy
         End Try
@@ -83,9 +83,9 @@ Public Module Module_JK_Funkcje
             Dim utf8Encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("UTF-8")
             ' The timestamp to the second keeps repeated exports apart. False means an existing
             ' file of that name is overwritten.
-            Dim writer As TextWriter = New StreamWriter(JK_LastChar(fb.SelectedPath, "\") &
-                                                        "Plik " & _pierwotna_nazwa_Pliku & " eksport dnia " & Format(Now(), "yyy-MM-dd HH-mm-ss") & ".xml",
-                                                        False, utf8Encoding)
+            Dim _Plik As String = JK_LastChar(fb.SelectedPath, "\") &
+                                  "Plik " & _pierwotna_nazwa_Pliku & " eksport dnia " & Format(Now(), "yyy-MM-dd HH-mm-ss") & ".xml"
+            Dim writer As TextWriter = New StreamWriter(_Plik, False, utf8Encoding)
 
             'Nagłówek
             writer.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
@@ -107,144 +107,166 @@ Public Module Module_JK_Funkcje
 
             Dim _Licznik_Naglowka As Integer = 0
             Dim _Suma_Vat As Double = 0
-            For Each row As DataRow In rows
-                'Sprawdzam czy nie ma daty...
-                Dim _DataRekord As Date
-                Try
-                    ' The first 10 characters are tried first, so a text holding both date and
-                    ' time still converts. If that fails, the whole value is converted directly.
-                    _DataRekord = Mid(row(_Pole_DataSprzedazy).ToString, 1, 10) 'Jak juz jest data.
-                Catch ex As Exception
+            Dim _Przerwano As Boolean = False
+            Try
+                For Each row As DataRow In rows
+                    'Sprawdzam czy nie ma daty...
+                    Dim _DataRekord As Date
                     Try
-                        _DataRekord = row(_Pole_DataSprzedazy)
-                    Catch exxx As Exception
-                        'Jak mamy błędny format daty
-                        JK_Komunikat(_Tlo.Czerwone,
-                                     _Ikona.ICO_Uwaga,
-                                     "",
-                                     "Błędny format daty!||Data: " & row(_Pole_DataSprzedazy) & "||Przerywam pracę!",
-                                     "",
-                                     _Button_Ikona.ICO_OK, "", _Button_Ikona.ICO_Brak, True, -1, DialogResult.OK)
-                        ' Exit For ends the loop early. Rows already written stay in the file, and
-                        ' the control section and closing tag below are still written.
-                        Exit For
+                        ' The first 10 characters are tried first, so a text holding both date and
+                        ' time still converts. If that fails, the whole value is converted directly.
+                        _DataRekord = Mid(row(_Pole_DataSprzedazy).ToString, 1, 10) 'Jak juz jest data.
+                    Catch ex As Exception
+                        Try
+                            _DataRekord = row(_Pole_DataSprzedazy)
+                        Catch exxx As Exception
+                            'Jak mamy błędny format daty
+                            JK_Komunikat(_Tlo.Czerwone,
+                                         _Ikona.ICO_Uwaga,
+                                         "",
+                                         "Błędny format daty!||Data: " & row(_Pole_DataSprzedazy) & "||Przerywam pracę!",
+                                         "",
+                                         _Button_Ikona.ICO_OK, "", _Button_Ikona.ICO_Brak, True, -1, DialogResult.OK)
+                            ' The export stops here, and the unfinished file is deleted below.
+                            _Przerwano = True
+                            Exit For
+                        End Try
                     End Try
-                End Try
 
-                ' Dates are compared as text, so _DataOd must already be in yyyy-MM-dd form. The
-                ' upper bound gets the literal suffix " 99:99:99": for an end date D the bound
-                ' reads "D 99:99:99", and a record formatted as just D is a prefix of it and sorts
-                ' below it, so the last day is included.
-                If Format(_DataRekord, "yyyy-MM-dd") >= _DataOd And Format(_DataRekord, "yyyy-MM-dd") <= Format(CDate(_DataDo), "yyyy-MM-dd 99:99:99") Then
-                    jk_Progres.Label.Text = "Eksport dokumentu: " & row(_Pole_NrDokumentu)
-                    ' DoEvents lets the progress label repaint inside the loop; the form is
-                    ' disabled, so clicks on it are ignored meanwhile.
-                    Application.DoEvents()
-                    _Licznik_Naglowka += 1
+                    ' Dates are compared as text, so _DataOd must already be in yyyy-MM-dd form. The
+                    ' upper bound gets the literal suffix " 99:99:99": for an end date D the bound
+                    ' reads "D 99:99:99", and a record formatted as just D is a prefix of it and sorts
+                    ' below it, so the last day is included.
+                    If Format(_DataRekord, "yyyy-MM-dd") >= _DataOd And Format(_DataRekord, "yyyy-MM-dd") <= Format(CDate(_DataDo), "yyyy-MM-dd 99:99:99") Then
+                        jk_Progres.Label.Text = "Eksport dokumentu: " & row(_Pole_NrDokumentu)
+                        ' DoEvents lets the progress label repaint inside the loop; the form is
+                        ' disabled, so clicks on it are ignored meanwhile.
+                        Application.DoEvents()
+                        _Licznik_Naglowka += 1
 
-                    writer.WriteLine("<tns:SprzedazWiersz>")
-                    writer.WriteLine("<tns:LpSprzedazy>" & _Licznik_Naglowka & "</tns:LpSprzedazy>")
-                    ' The default field name is "brak", so a caller that omits it reads a column
-                    ' of that name. Passing an empty string writes "brak" without reading any
-                    ' column.
-                    If _Pole_NIP.Trim <> "" Then
-                        ' & "" turns DBNull into an empty string. The cleaned NIP only decides
-                        ' emptiness; the trimmed raw value is what gets written, or "brak" when
-                        ' nothing is left.
-                        writer.WriteLine("<tns:NrKontrahenta>" & IIf(JK_NIP_usun_znaki(row(_Pole_NIP) & "").Trim = "", "brak", (row(_Pole_NIP) & "").ToString.Trim) & "</tns:NrKontrahenta>")
-                    Else
-                        writer.WriteLine("<tns:NrKontrahenta>brak</tns:NrKontrahenta>")
+                        writer.WriteLine("<tns:SprzedazWiersz>")
+                        writer.WriteLine("<tns:LpSprzedazy>" & _Licznik_Naglowka & "</tns:LpSprzedazy>")
+                        ' The default field name is "brak", so a caller that omits it reads a column
+                        ' of that name. Passing an empty string writes "brak" without reading any
+                        ' column.
+                        If _Pole_NIP.Trim <> "" Then
+                            ' & "" turns DBNull into an empty string. The cleaned NIP only decides
+                            ' emptiness; the trimmed raw value is what gets written, or "brak" when
+                            ' nothing is left.
+                            writer.WriteLine("<tns:NrKontrahenta>" & IIf(JK_NIP_usun_znaki(row(_Pole_NIP) & "").Trim = "", "brak", (row(_Pole_NIP) & "").ToString.Trim) & "</tns:NrKontrahenta>")
+                        Else
+                            writer.WriteLine("<tns:NrKontrahenta>brak</tns:NrKontrahenta>")
+                        End If
+
+                        'Obsługa nazwy klienta
+                        Dim _Nazwa As String = ""
+
+                        ' Name parts join in the order name, first name, surname, with one space
+                        ' between non-empty parts; "", "A", "B" gives "A B".
+                        If _Pole_Nazwa.Trim <> "" Then
+                            _Nazwa = (row(_Pole_Nazwa) & "").ToString.Trim
+                        End If
+                        If _Pole_Imie.Trim <> "" Then
+                            _Nazwa &= IIf((_Nazwa.Trim = ""), "", " ") & (row(_Pole_Imie) & "").ToString.Trim
+                        End If
+                        If _Pole_Nazwisko.Trim <> "" Then
+                            _Nazwa &= IIf((_Nazwa.Trim = ""), "", " ") & (row(_Pole_Nazwisko) & "").ToString.Trim
+                        End If
+
+
+                        ' "\N" is a literal backslash and N, since VB strings have no escapes. The
+                        ' ampersand becomes a space because a bare & makes the XML unreadable; angle
+                        ' brackets and quotes are escaped.
+                        writer.WriteLine("<tns:NazwaKontrahenta>" & Security.SecurityElement.Escape(_Nazwa.Replace("\N", "").Replace("&", " ").Trim) & "</tns:NazwaKontrahenta>")
+
+                        'Obsługiwam adres
+                        Dim _Adres As String = ""
+
+                        If _Pole_Miasto.Trim <> "" Then
+                            _Adres = (row(_Pole_Miasto) & "").ToString.Trim
+                        End If
+                        If _Pole_Adres1.Trim <> "" Then
+                            _Adres &= IIf((_Adres.Trim = ""), "", " ") & (row(_Pole_Adres1) & "").ToString.Trim
+                        End If
+                        If _Pole_Adres2.Trim <> "" Then
+                            _Adres &= IIf((_Adres.Trim = ""), "", " ") & (row(_Pole_Adres2) & "").ToString.Trim
+                        End If
+
+                        writer.WriteLine("<tns:AdresKontrahenta>" & Security.SecurityElement.Escape(_Adres.Replace("&", " ").Trim) & "</tns:AdresKontrahenta>")
+                        writer.WriteLine("<tns:DowodSprzedazy>" & Security.SecurityElement.Escape(row(_Pole_NrDokumentu).ToString) & "</tns:DowodSprzedazy>")
+                        writer.WriteLine("<tns:DataWystawienia>" & Format(_DataRekord, "yyyy-MM-dd") & "</tns:DataWystawienia>")
+                        writer.WriteLine("<tns:DataSprzedazy>" & Format(_DataRekord, "yyyy-MM-dd") & "</tns:DataSprzedazy>")
+
+                        Dim _Vat As Integer = 0
+                        If _Pole_stVAT.Trim <> "" Then
+                            ' The rate column must hold a fraction: 0.23 times 100 gives 23. A column
+                            ' holding 23 would give 2300 and match no case below. An empty value
+                            ' counts as rate 0.
+                            _Vat = CDbl(IIf((row(_Pole_stVAT) & "").ToString.Replace(".", ",").Trim = "", 0, (row(_Pole_stVAT) & "").ToString.Replace(".", ","))) * 100
+                        Else
+                            ' JK_Null turns DBNull into 0. Dots become commas because CDbl parses with
+                            ' the current culture, which is expected to use a decimal comma.
+                            Dim _Kwota_Vat As Double = Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero)
+                            Dim _Kwota_Netto As Double = Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero)
+
+                            ' Without a rate column the rate comes from the amounts: VAT 23.00 on net
+                            ' 100.00 gives 23, and VAT 8.00 on net 100.00 gives 8. The result goes
+                            ' into an Integer, so it is rounded once more. A net of zero gives an
+                            ' infinite or NaN ratio, and the conversion to Integer then throws.
+                            _Vat = Math.Round((_Kwota_Vat * 100) / _Kwota_Netto, 2, MidpointRounding.AwayFromZero)
+                        End If
+                        ' Only rates 0, 5, 7/8 and 22/23 write amount fields. A row with any other
+                        ' rate still gets a number, and its VAT still goes into the control total.
+                        Select Case _Vat
+
+                            Case 0
+                                ' Amounts are rounded to 2 places away from zero, and the comma goes
+                                ' back to a dot because the XML needs a dot decimal: 1234,5 is written
+                                ' as 1234.5.
+                                writer.WriteLine("<tns:K_13>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_13>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
+
+                            Case 5
+                                writer.WriteLine("<tns:K_15>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_15>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
+                                writer.WriteLine("<tns:K_16>" & Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_16>") 'Kwota podatku należnego
+
+                            Case 7, 8
+                                writer.WriteLine("<tns:K_17>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_17>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
+                                writer.WriteLine("<tns:K_18>" & Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_18>") 'Kwota podatku należnego
+
+                            Case 22, 23
+                                writer.WriteLine("<tns:K_19>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_19>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
+                                writer.WriteLine("<tns:K_20>" & Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_20>") 'Kwota podatku należnego
+
+                        End Select
+
+                        ' Each row is rounded before it is added, and the total is rounded again when
+                        ' written to drop Double error.
+                        _Suma_Vat += Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero) ' Łączna suma podatku należnego (VAT)
+
+                        writer.WriteLine("</tns:SprzedazWiersz>")
+                        ' Each finished row is flushed, so the file holds whole rows written so far.
+                        writer.Flush()
                     End If
-
-                    'Obsługa nazwy klienta
-                    Dim _Nazwa As String = ""
-
-                    ' Name parts join in the order name, first name, surname, with one space
-                    ' between non-empty parts; "", "A", "B" gives "A B".
-                    If _Pole_Nazwa.Trim <> "" Then
-                        _Nazwa = (row(_Pole_Nazwa) & "").ToString.Trim
-                    End If
-                    If _Pole_Imie.Trim <> "" Then
-                        _Nazwa &= IIf((_Nazwa.Trim = ""), "", " ") & (row(_Pole_Imie) & "").ToString.Trim
-                    End If
-                    If _Pole_Nazwisko.Trim <> "" Then
-                        _Nazwa &= IIf((_Nazwa.Trim = ""), "", " ") & (row(_Pole_Nazwisko) & "").ToString.Trim
-                    End If
-
-
-                    ' "\N" is a literal backslash and N, since VB strings have no escapes. The
-                    ' ampersand becomes a space because a bare & makes the XML unreadable.
-                    writer.WriteLine("<tns:NazwaKontrahenta>" & _Nazwa.Replace("\N", "").Replace("&", " ").Trim & "</tns:NazwaKontrahenta>")
-
-                    'Obsługiwam adres
-                    Dim _Adres As String = ""
-
-                    If _Pole_Miasto.Trim <> "" Then
-                        _Adres = (row(_Pole_Miasto) & "").ToString.Trim
-                    End If
-                    If _Pole_Adres1.Trim <> "" Then
-                        _Adres &= IIf((_Adres.Trim = ""), "", " ") & (row(_Pole_Adres1) & "").ToString.Trim
-                    End If
-                    If _Pole_Adres2.Trim <> "" Then
-                        _Adres &= IIf((_Adres.Trim = ""), "", " ") & (row(_Pole_Adres2) & "").ToString.Trim
-                    End If
-
-                    writer.WriteLine("<tns:AdresKontrahenta>" & _Adres.Replace("&", " ").Trim & "</tns:AdresKontrahenta>")
-                    writer.WriteLine("<tns:DowodSprzedazy>" & row(_Pole_NrDokumentu) & "</tns:DowodSprzedazy>")
-                    writer.WriteLine("<tns:DataWystawienia>" & Format(_DataRekord, "yyyy-MM-dd") & "</tns:DataWystawienia>")
-                    writer.WriteLine("<tns:DataSprzedazy>" & Format(_DataRekord, "yyyy-MM-dd") & "</tns:DataSprzedazy>")
-
-                    Dim _Vat As Integer = 0
-                    If _Pole_stVAT.Trim <> "" Then
-                        ' The rate column must hold a fraction: 0.23 times 100 gives 23. A column
-                        ' holding 23 would give 2300 and match no case below. An empty value
-                        ' counts as rate 0.
-                        _Vat = CDbl(IIf((row(_Pole_stVAT) & "").ToString.Replace(".", ",").Trim = "", 0, (row(_Pole_stVAT) & "").ToString.Replace(".", ","))) * 100
-                    Else
-                        ' JK_Null turns DBNull into 0. Dots become commas because CDbl parses with
-                        ' the current culture, which is expected to use a decimal comma.
-                        Dim _Kwota_Vat As Double = Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero)
-                        Dim _Kwota_Netto As Double = Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero)
-
-                        ' Without a rate column the rate comes from the amounts: VAT 23.00 on net
-                        ' 100.00 gives 23, and VAT 8.00 on net 100.00 gives 8. The result goes
-                        ' into an Integer, so it is rounded once more. A net of zero gives an
-                        ' infinite or NaN ratio, and the conversion to Integer then throws.
-                        _Vat = Math.Round((_Kwota_Vat * 100) / _Kwota_Netto, 2, MidpointRounding.AwayFromZero)
-                    End If
-                    ' Only rates 0, 5, 7/8 and 22/23 write amount fields. A row with any other
-                    ' rate still gets a number, and its VAT still goes into the control total.
-                    Select Case _Vat
-
-                        Case 0
-                            ' Amounts are rounded to 2 places away from zero, and the comma goes
-                            ' back to a dot because the XML needs a dot decimal: 1234,5 is written
-                            ' as 1234.5.
-                            writer.WriteLine("<tns:K_13>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_13>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
-
-                        Case 5
-                            writer.WriteLine("<tns:K_15>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_15>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
-                            writer.WriteLine("<tns:K_16>" & Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_16>") 'Kwota podatku należnego
-
-                        Case 7, 8
-                            writer.WriteLine("<tns:K_17>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_17>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
-                            writer.WriteLine("<tns:K_18>" & Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_18>") 'Kwota podatku należnego
-
-                        Case 22, 23
-                            writer.WriteLine("<tns:K_19>" & Math.Round(CDbl(JK_Null(row(_Pole_Netto), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_19>") 'Do 3 m-ca mogą być same 0 (Wartość sprzedaży netto)
-                            writer.WriteLine("<tns:K_20>" & Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero).ToString.Replace(",", ".") & "</tns:K_20>") 'Kwota podatku należnego
-
-                    End Select
-
-                    ' Each row is rounded before it is added, and the total is rounded again when
-                    ' written to drop Double error.
-                    _Suma_Vat += Math.Round(CDbl(JK_Null(row(_Pole_Vat), 0).ToString.Replace(".", ",")), 2, MidpointRounding.AwayFromZero) ' Łączna suma podatku należnego (VAT)
-
-                    writer.WriteLine("</tns:SprzedazWiersz>")
-                    ' Each finished row is flushed, so the file holds whole rows written so far.
-                    writer.Flush()
-                End If
-            Next
+                Next
+            Catch ex As Exception
+                ' A row that cannot be written (an amount that is not a number, a net of zero)
+                ' stops the export as a wrong date does.
+                JK_Komunikat(_Tlo.Czerwone,
+                             _Ikona.ICO_Uwaga,
+                             "",
+                             "Błąd eksportu!||" & ex.Message & "||Przerywam pracę!",
+                             "",
+                             _Button_Ikona.ICO_OK, "", _Button_Ikona.ICO_Brak, True, -1, DialogResult.OK)
+                _Przerwano = True
+            End Try
+            If _Przerwano Then
+                ' A stopped export leaves no file, so no truncated declaration looks complete.
+                writer.Close()
+                File.Delete(_Plik)
+                JK_Progres_Ukryj(jk_Progres)
+                _Forma.Enabled = True
+                Exit Sub
+            End If
             ' The control section is written only when at least one row fell in the range.
             ' LiczbaWierszySprzedazy then equals the last LpSprzedazy.
             If _Licznik_Naglowka > 0 Then
@@ -297,6 +319,8 @@ Public Module Module_JK_Funkcje
         Catch ex As Exception
             'Brak połączenia
             Return -1
+        Finally
+            sock.Close()
         End Try
     End Function
 
@@ -755,9 +779,9 @@ Public Module Module_JK_Funkcje
                             "TO", "TT", "TN", "TR", "TM", "TC", "TV", "UG", "UA", "UY", "UZ", "VU", "WF", "VA", "VE", "HU", "GB", "VN", "IT", "CI", _
                             "BV", "CX", "IM", "SH", "AX", "CK", "VI", "HM", "CC", "MH", "FO", "SB", "ST", "ZM", "ZW", "AE"}
                 ' The two characters right before the digits are checked, assuming the digits come
-                ' last: "PL123" has length 5 and 3 digits, so Mid starts at 1 and reads "PL". The
-                ' lookup is case sensitive, so "pl" is not found and only digits are returned.
-                If Array.IndexOf(_SymboleKraju, Mid(_CleanNIP.ToString, _dlugoscNIP - _DlugoscDozolonego - 1, 2)) > -1 Then
+                ' last: "PL123" has length 5 and 3 digits, so Mid starts at 1 and reads "PL". A
+                ' lower-case "pl" is found as well.
+                If Array.IndexOf(_SymboleKraju, Mid(_CleanNIP.ToString, _dlugoscNIP - _DlugoscDozolonego - 1, 2).ToUpper) > -1 Then
                     _DozolonyZnak = Mid(_CleanNIP.ToString, _dlugoscNIP - _DlugoscDozolonego - 1, 2).ToUpper & _DozolonyZnak
                 End If
             End If
