@@ -17,7 +17,7 @@ Public Class T003_ImportPK
         JK_Rejestry.Rejestr_Zapisz("Hasło", "", False)
         JK_Rejestry.Rejestr_Zapisz("Ścieżka do XL-a", AppDomain.CurrentDomain.BaseDirectory, False)
         Baza.SQL("ERPXL_Firma", "DELETE FROM CDN.Firma WHERE Frm_Nazwa1 = @p0; INSERT INTO CDN.Firma (Frm_GIDTyp, Frm_GIDFirma, Frm_NIP, Frm_Nazwa1) VALUES (0, 77, '123-456-78 90', @p0); " &
-                               "DELETE FROM CDN.Nazwy WHERE Naz_GIDFirma = 77; INSERT INTO CDN.Nazwy (Naz_GIDTyp, Naz_GIDFirma, Naz_Nazwa, Naz_Archiwalny) VALUES (464, 77, 'PK ', 0), (464, 77, 'ARCH', 1), (999, 77, 'INNE', 0); " &
+                               "DELETE FROM CDN.Nazwy WHERE Naz_GIDFirma = 77; INSERT INTO CDN.Nazwy (Naz_GIDTyp, Naz_GIDFirma, Naz_Nazwa, Naz_Archiwalny) VALUES (464, 77, 'PK ', 0), (464, 77, 'RK', 0), (464, 77, 'ARCH', 1), (999, 77, 'INNE', 0); " &
                                "DELETE FROM CDN.DekretyElem WHERE DkE_DkNId IN (SELECT DkN_GIDNumer FROM CDN.DekretyNag WHERE DkN_Opis LIKE @p1); DELETE FROM CDN.DekretyNag WHERE DkN_Opis LIKE @p1",
                  "Firma Testowa", Naglowek_Opisu & "%")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Arkusz))
@@ -51,14 +51,15 @@ Public Class T003_ImportPK
     <Fact>
     Public Sub Start_laczy_z_baza_XL_firma_i_dzienniki()
         Dim _Stan As String = ""
+        Dim _Dzienniki = Function(f As JK_Import_PK_XL.Form1) String.Join(",", CType(f.ComboBox_Dziennik.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("Naz_Nazwa")))
         Z_Oknem(Sub(f)
-                    _Stan = f.Text.StartsWith("Import PK XL [DEMO ver.") & "|" & String.Join(",", CType(f.ComboBox_Dziennik.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("Naz_Nazwa"))) &
-                            "|" & f.ComboBox_Importuj_Do_Firmy.Enabled
+                    _Stan = f.Text.StartsWith("Import PK XL [DEMO ver.") & "|" & _Dzienniki(f) & "|" & f.ComboBox_Importuj_Do_Firmy.Enabled
+                    f.ComboBox_Dziennik.SelectedIndex = 1
                     f.DateTimePicker_DataDokumentu.Focus()
                     f.TextBox_Opis.Focus()
-                    _Stan &= "|" & CType(f.ComboBox_Dziennik.DataSource, DataTable).Rows.Count
+                    _Stan &= "|" & _Dzienniki(f) & "|" & f.ComboBox_Dziennik.Text
                 End Sub)
-        Assert.Equal("True|PK|False|2", _Stan)
+        Assert.Equal("True|PK,RK|False|PK,RK|RK", _Stan)
         Assert.Equal(77, JK_Import_PK_XL.JK_CDNXL.GidFirma_XL)
         Assert.Equal("1234567890", JK_Rejestry.Rejestr_Odczytaj("NIP", False))
     End Sub
@@ -90,13 +91,18 @@ Public Class T003_ImportPK
                     JK_Import_PK_XL.JK_CDNXL._DataTable.Rows.Add(#5/1/2024#, 10, "FV/1", "400", "201", "dobra")
                     JK_Import_PK_XL.JK_CDNXL._DataTable.Rows.Add(#5/2/2024#, 20, "FV/2", DBNull.Value, DBNull.Value, "bez kont")
                     JK_Import_PK_XL.JK_CDNXL.JK_XLDodajDokumentKHZbiorczy()
+                    f.TextBox_Opis.Text = Naglowek_Opisu & " bez kwoty"
+                    JK_Import_PK_XL.JK_CDNXL._DataTable.Rows.Clear()
+                    JK_Import_PK_XL.JK_CDNXL._DataTable.Rows.Add(#5/3/2024#, DBNull.Value, "FV/3", "400", "201", "bez kwoty")
+                    JK_Import_PK_XL.JK_CDNXL.JK_XLDodajDokumentKHZbiorczy()
                     JK_Rejestry.Rejestr_Zapisz("Hasło", "złe", False)
                     f.TextBox_Opis.Text = Naglowek_Opisu & " bez logowania"
                     JK_Import_PK_XL.JK_CDNXL.JK_XLDodajDokumentKHZbiorczy()
                     _Status = Status()
                 End Sub)
         Assert.Contains("Błąd (JK_XLDodajDekretSkladowy): 5", _Status)
-        Assert.Contains("Skasowano błędny dokument.", _Status)
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(_Status, "Skasowano błędny dokument\.").Count)
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(_Status, "Wylogowywano poprawnie\.").Count)
         Assert.Contains("Błąd logowania: 3", _Status)
         Assert.Equal(0, Baza.SQL("ERPXL_Firma", "SELECT DkN_GIDNumer FROM CDN.DekretyNag WHERE DkN_Opis LIKE @p0", Naglowek_Opisu & " %").Rows.Count)
     End Sub

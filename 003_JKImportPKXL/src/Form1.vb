@@ -176,16 +176,17 @@ Public Class Form1
                 ' are both blank are skipped. The sheet name is the "Nazwa arkusza" parameter plus
                 ' "$".
                 Dim sql As String = "SELECT " & IIf(demo, " TOP  6 ", "") & " * FROM [" & Rejestr_Odczytaj("Nazwa arkusza", False) & "$] where RTRIM(LTRIM([Konto Wn])) <> '' or RTRIM(LTRIM([Konto Ma])) <> ''"
-                Dim Con As OleDbConnection = New OleDbConnection(ConStr)
-                Con.Open()
-                Dim MyCmd As New OleDbCommand(sql, Con)
-                Dim adapter As New OleDbDataAdapter(MyCmd)
-                adapter.Fill(_DataTable)
+                Using Con As OleDbConnection = New OleDbConnection(ConStr)
+                    Con.Open()
+                    Dim MyCmd As New OleDbCommand(sql, Con)
+                    Dim adapter As New OleDbDataAdapter(MyCmd)
+                    adapter.Fill(_DataTable)
 
-                adapter.Dispose()
-                MyCmd.Dispose()
-                Con.Close()
-                Con.Dispose()
+                    adapter.Dispose()
+                    MyCmd.Dispose()
+                    Con.Close()
+                    Con.Dispose()
+                End Using
 
                 Button_Zapisz.Enabled = True
 
@@ -260,10 +261,11 @@ Public Class Form1
     End Sub
 
     Private Sub DateTimePicker_DataDokumentu_LostFocus(sender As Object, e As EventArgs) Handles DateTimePicker_DataDokumentu.LostFocus
-        ' Unlike Load, this query has no Naz_Archiwalny filter, so archived journals are listed as
-        ' well.
-        Dim _DataTable_Dziennik As DataTable = Tabela_Select("rtrim(Naz_Nazwa) as Naz_Nazwa", "CDN.Nazwy", "(Naz_GIDTyp = 464) AND (Naz_GIDFirma = " & GidFirma_XL & ") ", "Naz_Nazwa", False, 0)
+        ' As at Load, archived journals are left out, and the chosen journal stays chosen.
+        Dim _Dziennik As String = ComboBox_Dziennik.Text
+        Dim _DataTable_Dziennik As DataTable = Tabela_Select("rtrim(Naz_Nazwa) as Naz_Nazwa", "CDN.Nazwy", "(Naz_GIDTyp = 464) AND (Naz_GIDFirma = " & GidFirma_XL & ") AND (Naz_Archiwalny = 0)", "Naz_Nazwa", False, 0)
         ComboBox_Dziennik.DisplayMember = "Naz_Nazwa"
         ComboBox_Dziennik.DataSource = _DataTable_Dziennik
+        ComboBox_Dziennik.Text = _Dziennik
     End Sub
 End Class

@@ -164,25 +164,31 @@ Module JK_CDNXL
         ' Uses the module-level table, which must be filled first. With no rows this returns True,
         ' so the header is closed with no entries.
         For Each row As DataRow In _DataTable.Rows
-            Dekret = New cdn_api.XLDekretInfo_20220
-            With Dekret
-                .Wersja = Wersja_API_XL
-                .Tryb = 2
-                .GIDFirma = GidFirma_XL
-                ' The posting date comes from the form for every row. Only the document date comes
-                ' from the row.
-                .Data = JK_Data2XL(JK_Import_PK_XL.Form1.DateTimePicker_DataDokumentu.Value)
-                ' Row values are converted implicitly. A DBNull in Data, Kwota, Nr dokumentu or
-                ' Opis throws here, and the exception reaches the caller uncaught.
-                .DataDokumentu = JK_Data2XL(row("Data"))
-                .Kwota = row("Kwota")
-                .NumerDokumentu = row("Nr dokumentu")
-                .Dziennik = JK_Import_PK_XL.Form1.ComboBox_Dziennik.Text
-                .Bufor = "BUFOR"
-                .KontoDebet = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Null(row("Konto Wn"), "")
-                .KontoCredit = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Null(row("Konto Ma"), "")
-                .Opis = row("Opis")
-            End With
+            Try
+                Dekret = New cdn_api.XLDekretInfo_20220
+                With Dekret
+                    .Wersja = Wersja_API_XL
+                    .Tryb = 2
+                    .GIDFirma = GidFirma_XL
+                    ' The posting date comes from the form for every row. Only the document date comes
+                    ' from the row.
+                    .Data = JK_Data2XL(JK_Import_PK_XL.Form1.DateTimePicker_DataDokumentu.Value)
+                    ' Row values are converted implicitly. A DBNull in Data, Kwota, Nr dokumentu or
+                    ' Opis throws here; the Catch stops at that row, as at a rejected one.
+                    .DataDokumentu = JK_Data2XL(row("Data"))
+                    .Kwota = row("Kwota")
+                    .NumerDokumentu = row("Nr dokumentu")
+                    .Dziennik = JK_Import_PK_XL.Form1.ComboBox_Dziennik.Text
+                    .Bufor = "BUFOR"
+                    .KontoDebet = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Null(row("Konto Wn"), "")
+                    .KontoCredit = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Null(row("Konto Ma"), "")
+                    .Opis = row("Opis")
+                End With
+            Catch ex As Exception
+                JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd (JK_XLDodajDekretSkladowy): " & ex.Message, False, "")
+                Wynik = False
+                Exit For
+            End Try
 
             Wynik_XL = cdn_api.cdn_api.XLDodajDekretSkladowy(Sesja_XL, Dekret)
             If Wynik_XL <> 0 Then
@@ -276,9 +282,9 @@ Module JK_CDNXL
             .Wersja = Wersja_API_XL
             .Typ = 4
 
-            .ZamFirma = "Range('b2').Value"
-            .ZamNumer = "Range('c2').Value"
-            .ZamTyp = "Range('a2').Value"
+            .ZamFirma = _DataTable.Rows(0)(1)
+            .ZamNumer = _DataTable.Rows(0)(2)
+            .ZamTyp = _DataTable.Rows(0)(0)
         End With
 
         Wynik_XL = 0
@@ -286,7 +292,7 @@ Module JK_CDNXL
         Wynik_XL = cdn_api.cdn_api.XLNowyDokument(Sesja_XL, IDDokumentu, DokInfo)
 
         If Wynik_XL <> 0 Then
-            Wynik_XL = MsgBox("Błąd dodawania nagłówka: " & Wynik_XL)
+            MsgBox("Błąd dodawania nagłówka: " & Wynik_XL)
         End If
     End Sub
     '-----------------------
@@ -313,7 +319,8 @@ Module JK_CDNXL
         Dim GidNumer As Integer
 
         Do
-            If True = False Then
+            ' The first free row is the one after the sheet's last row (row 1 is the header).
+            If rowIndex - 2 >= _DataTable.Rows.Count Then
                 GidNumer = Int(rowIndex)
                 Exit Do
             End If
@@ -335,10 +342,10 @@ Module JK_CDNXL
 
             With ElemInfo
                 .Wersja = Wersja_API_XL
-                .ZamFirma = "Range('b' & x).Value"
-                .ZamTyp = "Range('a' & x).Value"
-                .ZamNumer = "Range('c' & x).Value"
-                .ZamLp = "Range('d' & x).Value"
+                .ZamFirma = _DataTable.Rows(x - 2)(1)
+                .ZamTyp = _DataTable.Rows(x - 2)(0)
+                .ZamNumer = _DataTable.Rows(x - 2)(2)
+                .ZamLp = _DataTable.Rows(x - 2)(3)
             End With
 
             Wynik_XL = 0
@@ -357,8 +364,8 @@ Module JK_CDNXL
         Dim Wynik As Integer = -1
         '-----------------------
         Try
-            ' Returns -1 if login fails or an exception is thrown. Otherwise it returns the ID
-            ' filled by XLNowyKontrahent.
+            ' Returns -1 if login fails, an exception is thrown or XLNowyKontrahent returns an
+            ' error. Otherwise it returns the ID filled by XLNowyKontrahent.
             If LogowanieAutomatyczne_XL() = True Then
                 Dim ID As Integer = 0
                 Dim KNTInfo As New cdn_api.XLKontrahentInfo_20220
@@ -370,7 +377,7 @@ Module JK_CDNXL
                 ' Logs out directly, so no logout status is written.
                 cdn_api.cdn_api.XLLogout(Sesja_XL)
 
-                Wynik = ID
+                If ret = 0 Then Wynik = ID
             End If
         Catch ex As Exception
             Dim Wynik2 = 0
@@ -387,10 +394,12 @@ Module JK_CDNXL
         x1 = LogowanieAutomatyczne_XL()
         If x1 = True Then
             ' The order matters. The positions and the close both depend on IDDokumentu from the
-            ' header step.
+            ' header step, so they run only when the header was added.
             DodajNaglowek()
-            DodajPozycje()
-            ZamknijNaglowek()
+            If Wynik_XL = 0 Then
+                DodajPozycje()
+                ZamknijNaglowek()
+            End If
             Wyloguj_XL()
         End If
     End Sub
