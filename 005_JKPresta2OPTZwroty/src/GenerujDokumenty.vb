@@ -51,9 +51,10 @@ Module GenerujDokumenty
             JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis(Form1.TSL_Status.Text, False)
 
             Dim _paragony_z_optima As System.Data.DataTable = Nothing
-            ' DISTINCT collapses the per-product detail rows. An order still yields one row per
-            ' distinct history date that passes the filter.
-            Dim _column_select As String = "distinct oh.date_add as 'Data wykonania zwrotu', od.id_order, par.nr_paragonu as 'Numer_Paragonu'"
+            ' Grouped by order (see the call below), so an order yields one row: the per-product
+            ' detail rows and its history entries that pass the filter collapse, and the refund
+            ' date is the latest of those entries.
+            Dim _column_select As String = "max(oh.date_add) as 'Data wykonania zwrotu', od.id_order, par.nr_paragonu as 'Numer_Paragonu'"
             Dim _column_select_2 As String = "od.id_order as 'Numer zamówienia', od.id_order_detail as 'Numer pomocniczy zamówienia', od.product_id as 'ID produktu', od.product_id as 'Indeks produktu', o.date_add as 'Data złożenia zamówienia',par.date_add as 'Data wystawienia paragonu', par.nr_paragonu as 'Numer_Paragonu', od.product_name as 'Nazwa produktu', od.product_quantity as 'Ilość zakupiona', od.product_quantity_refunded as 'Ilość zwrócona', od.unit_price_tax_excl as 'Cena sprzedaży netto', od.unit_price_tax_incl as 'Cena sprzedaży brutto', oh.date_add as 'Data wykonania zwrotu', oh.id_order_state as 'Status zamówienia', od.W_Optimie as 'W optimie'"
 
             Dim _table As String = "ps_order_detail od LEFT JOIN ps_orders o on o.id_order = od.id_order LEFT JOIN ps_order_history oh on oh.id_order = od.id_order LEFT JOIN ps_paragony par on par.id_order = od.id_order LEFT JOIN ps_product pro on pro.id_product = od.product_id"
@@ -74,7 +75,7 @@ Module GenerujDokumenty
             ' With checking on, the text "par.nr_paragonu DESC LIMIT n" goes in as the fourth
             ' argument, n being the test setting. With checking off, an empty string goes in and
             ' no limit is added.
-            _paragony_z_optima = Tabela_Select_MySQL(_column_select, _table, _where, IIf(_bez_kontroli_pobranych_dokumentow, "", "par.nr_paragonu DESC LIMIT " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przy testach odczytaj ostatnie x zapisów", False).ToString), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
+            _paragony_z_optima = Tabela_Select_MySQL(_column_select, _table, _where & " group by od.id_order, par.nr_paragonu", IIf(_bez_kontroli_pobranych_dokumentow, "", "par.nr_paragonu DESC LIMIT " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przy testach odczytaj ostatnie x zapisów", False).ToString), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
 
             Form1.TSL_Status.Text = "Importowanie paragonów z bazy " & elem_Tablica_Sklepow(3).ToString
             Form1.TS_Lewy.Refresh()
@@ -92,11 +93,9 @@ Module GenerujDokumenty
                     ' Each receipt gets its own session, so the Save below commits only the
                     ' correction built for this row.
                     JK_Bibliotekax_4.Module_OPT.JK_OPT_Sesja = JK_Bibliotekax_4.Module_OPT.JK_OPT_Login.CreateSession
-                    ' Numer_Paragonu must not be NULL at this point. ps_paragony is LEFT JOINed,
-                    ' and assigning DBNull to a String throws here, outside the Try below. The
-                    ' exception ends the loop over all remaining rows and shops and is caught only
-                    ' in Generuj_Dokumenty.
-                    Dim Numer_Paragonu As String = elem("Numer_Paragonu")
+                    ' ps_paragony is LEFT JOINed, so an order without a receipt gives NULL here;
+                    ' & "" makes it empty, and the order is reported as having no receipt in Optima.
+                    Dim Numer_Paragonu As String = elem("Numer_Paragonu") & ""
                     Ilosc_curr = Ilosc_curr + 1
                     Form1.TSL_Status.Text = "Importowanie PA z bazy " & elem_Tablica_Sklepow(3).ToString & "(Numer_Paragonu = " & Numer_Paragonu & ") (" & Ilosc_curr & " z " & Ilosc_All & ")"
                     Form1.TS_Lewy.Refresh()
@@ -199,9 +198,9 @@ Module GenerujDokumenty
                             JK_Bibliotekax_4.Module_JK_Funkcje.JK_Redukuj_Pamiec()
                             ' procedura oznaczania dokumentów ze już były przenoszone
                             If Not _bez_oznaczania_pobranych_dokumentow Then
-                                ' Every detail row of the order is marked, including lines that
-                                ' were not refunded.
-                                JK_Bibliotekax_4.Module_MySQL.Tabela_WykonajPolecenie_MySQL("update `ps_order_detail` set `W_Optimie`=1  WHERE `id_order` = " & elem("id_order"), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
+                                ' Only the refunded lines of the order are marked, so a later
+                                ' refund of another line is still read.
+                                JK_Bibliotekax_4.Module_MySQL.Tabela_WykonajPolecenie_MySQL("update `ps_order_detail` set `W_Optimie`=1  WHERE `id_order` = " & elem("id_order") & " AND `product_quantity_refunded` > 0", elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
                             End If
 
 
