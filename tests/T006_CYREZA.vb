@@ -123,15 +123,26 @@ Public Class T006_CYREZA
         Dim _Mag As Integer = Magazyn("6E")
         Dim _RO As Integer = RO("RO/6E/", 0, Gotowka(), {Towar("6E", _Mag, 10), _Mag, 1})
         Dim _Status As String = ""
-        Z_Oknem(Sub(f)
-                    f.Button_Generuj_Teraz.PerformClick()
-                    _Status = Module_Form_Status.Form_Status_Formatka.RichTextBox_Opis.Text
-                End Sub)
+        Dim _Generuj As Action(Of CYREZA.Form1) = Sub(f)
+                                                      f.Button_Generuj_Teraz.PerformClick()
+                                                      _Status = Module_Form_Status.Form_Status_Formatka.RichTextBox_Opis.Text
+                                                  End Sub
+        Z_Oknem(_Generuj)
         Assert.True(CYREZA.GenerujDokumenty.GenerujDokumenty_BLAD)
         Assert.Contains("Błąd generowania dokumentu : RO/6E/" & Znacznik, _Status)
         Assert.Contains("Brak towaru 6E" & Znacznik, _Status)
         Assert.Equal(0, WZ(_RO).Rows.Count)
         Assert.Equal({_RO}, Tabela_CYREZA("-1", "RO/6E/").Rows.Cast(Of DataRow).Select(Function(w) CInt(w(0))))
+        ' A receipt the aggregation counts as failed (its line released past its quantity) is such an error too.
+        Ustawienia("RO/6A/", "-1", "Nie", False)
+        _Mag = Magazyn("6A")
+        _RO = RO("RO/6A/", 0, Gotowka(), {Towar("6A", _Mag, 10, 10, 100), _Mag, 2})
+        Baza.SQL("CDN_Firma", "INSERT INTO CDN.TraSElem (TrS_TrEID, TrS_TrEIdWydania, TrS_Ilosc) SELECT TrE_TrEID, 999, 3 FROM CDN.TraElem WHERE TrE_TrNId = @p0", _RO)
+        Z_Oknem(_Generuj)
+        Assert.True(CYREZA.GenerujDokumenty.GenerujDokumenty_BLAD)
+        Assert.Contains("Błąd generowania dokumentu : RO/6A/" & Znacznik, _Status)
+        Assert.Contains("AgregujDokumenty2: błędów 1", _Status)
+        Assert.Equal(0, WZ(_RO).Rows.Count)
     End Sub
 
     <Fact>

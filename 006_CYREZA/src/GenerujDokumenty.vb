@@ -317,6 +317,10 @@ Module GenerujDokumenty
                                     _DataRow.Item("MagID"), _
                                     306, _
                                     sukces_agr, blad_agr, msg)
+                            _rswsXL.Close()
+                            ' A document the aggregation failed on is an error of this receipt:
+                            ' nothing is saved or deleted, and the Catch below reports it.
+                            If blad_agr > 0 Then Throw New Exception("AgregujDokumenty2: błędów " & blad_agr & ", komunikat " & msg)
 
 
                             ' This save must come before the second relation query, which has to
