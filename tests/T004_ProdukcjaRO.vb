@@ -173,8 +173,14 @@ Public Class T004_ProdukcjaRO
     Public Sub Receptura_mnozniki_ilosci_i_ceny_z_reki_filtr_i_zmiana()
         Dim d As Dane = Wyrob("4R")
         RO("RO/4R/", 0, Nothing, {d.P, d.MagA, 4})
+        ' Q: its default recipe has no components; Z: no default recipe, its only one has no components.
+        Dim _Q As Integer = Wstaw("INSERT INTO CDN.Towary (Twr_Kod, Twr_Produkt) VALUES (@p0, 1)", "4RQ" & Znacznik), _Z As Integer = Wstaw("INSERT INTO CDN.Towary (Twr_Kod, Twr_Produkt) VALUES (@p0, 1)", "4RZ" & Znacznik)
+        Baza.SQL("CDN_Firma", "INSERT INTO CDN.ProdReceptury (PdR_TwrId, PdR_Kod, PdR_Nazwa, PdR_Ilosc, PdR_Domyslna) VALUES (@p0, 'Q', 'pusta', 1, 1), (@p1, 'Z', 'pusta', 1, 0)", _Q, _Z)
+        RO("RO/4R/Q", 0, Nothing, {_Q, d.MagA, 2})
+        RO("RO/4R/Z", 0, Nothing, {_Z, d.MagA, 2})
         Dim _Stan As New List(Of String)
         Dim _Okna = Z_Oknem(Sub(f)
+                                _Stan.Add(Lista(f))
                                 f.DGV_UZ.Rows(0).Selected = True
                                 f.NumericUpDown_Wielokrotnosc.Value = 3
                                 f.NumericUpDown_Wielokrotnosc_DOD.Value = 0.5D
@@ -188,11 +194,21 @@ Public Class T004_ProdukcjaRO
                                 f.TextBox_Surowce_Filtruj.Text = "s2"
                                 f.Button_Filtruj_Surowce.PerformClick()
                                 _Stan.Add(Tekst(f.NumericUpDown_Wielokrotnosc.Value) & ";" & Tekst(f.NumericUpDown_Wielokrotnosc_DOD.Value) & "|" & Surowce(f, "Ilosc", "Wartosc"))
+                                f.DGV_UZ.ClearSelection()
+                                f.DGV_UZ.Rows(1).Selected = True
+                                _Stan.Add(f.ComboBox_Receptura.Text & "|" & Surowce(f, "Ilosc"))
+                                f.DGV_UZ.ClearSelection()
+                                f.DGV_UZ.Rows(2).Selected = True
+                                f.ComboBox_Receptura.SelectedIndex = 0
+                                _Stan.Add(Tekst(f.NumericUpDown_Wielokrotnosc.Value) & "|" & f.ComboBox_Receptura.Text & "|" & Surowce(f, "Ilosc"))
+                                f.DGV_UZ.ClearSelection()
+                                f.DGV_UZ.Rows(0).Selected = True
                                 f.TextBox_Surowce_Filtruj.Text = ""
                                 f.ComboBox_Receptura.SelectedIndex = 1
                                 _Stan.Add(Tekst(f.NumericUpDown_Wielokrotnosc.Value) & ";" & Tekst(f.NumericUpDown_Wielokrotnosc_DOD.Value) & "|" & Surowce(f, "Ilosc", "Wartosc"))
                             End Sub)
-        Assert.Equal({"S1:3;9.5;95 S2:1;3.5;8.75 S3:2;6.5;65", "S1:0;0;95 S2:4;3.333;13.33 S3:0;0;65|Red", "3;0.5|S2:3.5;13.33", "0.5;0|S1:0.5;5"}, _Stan)
+        Assert.Equal({"RO/4R/,RO/4R/Q,RO/4R/Z", "S1:3;9.5;95 S2:1;3.5;8.75 S3:2;6.5;65", "S1:0;0;95 S2:4;3.333;13.33 S3:0;0;65|Red", "3;0.5|S2:3.5;13.33",
+                      "[Q] pusta|", "1|[Z] pusta|", "0.5;0|S1:0.5;5"}, _Stan)
         Assert.Contains(_Okna, Function(t) t.Contains("Zmieniono wielokrotność receptury") AndAlso t.Contains("z: 3,0000 na: 0,5000"))
     End Sub
 
@@ -200,7 +216,9 @@ Public Class T004_ProdukcjaRO
     Public Sub Dodanie_surowca_z_okna_wyboru_i_usuniecie_pozycji_receptury()
         Dim d As Dane = Wyrob("4D")
         RO("RO/4D/", 0, Nothing, {d.P, d.MagA, 4})
-        Dim _S4 As Integer = Towar("4DS4", d.MagB, 0)
+        Dim _S4 As Integer = Towar("4DS4", d.MagB, 0), _Q As Integer = Wstaw("INSERT INTO CDN.Towary (Twr_Kod, Twr_Produkt) VALUES (@p0, 1)", "4DQ" & Znacznik)
+        Baza.SQL("CDN_Firma", "INSERT INTO CDN.ProdReceptury (PdR_TwrId, PdR_Kod, PdR_Ilosc, PdR_Domyslna) VALUES (@p0, 'Q', 1, 1)", _Q)
+        RO("RO/4D/Q", 0, Nothing, {_Q, d.MagA, 1})
         Baza.SQL("CDN_Firma", "INSERT INTO CDN.TwrCeny (TwC_TwrID, TwC_TwCNumer, TwC_Wartosc) VALUES (@p0, 1, 12); INSERT INTO CDN.TwrJMZ (TwJZ_TwrID, TwJZ_JM, TwJZ_JMPrzelicznikL) VALUES (@p0, 'opak', 6)", _S4)
         Dim _Wybor = Function(_Okno As Form) As DialogResult
                          Dim _Dialog As Form2 = TryCast(_Okno, Form2)
@@ -225,8 +243,12 @@ Public Class T004_ProdukcjaRO
                     f.DGV_UZ.ClearSelection()
                     f.DGV_UZ.Rows(0).Selected = True
                     _Stan.Add(Surowce(f, "Ilosc"))
+                    f.DGV_UZ.ClearSelection()
+                    f.DGV_UZ.Rows(1).Selected = True
+                    f.Button_Dodaj_Surowiec.PerformClick()
+                    _Stan.Add(Surowce(f, "Receptura", "IloscZreki"))
                 End Sub, _Wybor)
-        Assert.Equal({"S1:;szt;0;10;60;4DA S2:;szt;0;2.5;5;4DA S3:;opak;0;10;40;4DB S4:z ręki;opak;1.5;72;108;4DB|LightBlue", "S1:6 S3:4"}, _Stan)
+        Assert.Equal({"S1:;szt;0;10;60;4DA S2:;szt;0;2.5;5;4DA S3:;opak;0;10;40;4DB S4:z ręki;opak;1.5;72;108;4DB|LightBlue", "S1:6 S3:4", "S4:z ręki;1.5"}, _Stan)
     End Sub
 
     <Fact>

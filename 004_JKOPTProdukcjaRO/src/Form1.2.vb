@@ -266,10 +266,10 @@ Partial Public Class Form1
             If TextBox_Surowce_Filtruj.Text.Trim <> "" Then
 
                 ' Doubling single quotes keeps the text inside the quoted literal of the Select
-                ' expression.
+                ' expression. The filter runs on this product's table, empty when its recipe is.
                 Filtruj = TextBox_Surowce_Filtruj.Text.Trim.Replace("'", "''")
 
-                dr_Filtr = CType(DGV_Surowce.DataSource, DataTable).Select(" Receptura like  '%" & Filtruj & "%' or " &
+                dr_Filtr = ds_surowce2.Select(" Receptura like  '%" & Filtruj & "%' or " &
                                                                                                    "Twr_Kod like '%" & Filtruj & "%' or " &
                                                                                                    "Twr_EAN like '%" & Filtruj & "%' or " &
                                                                                                    "Twr_Nazwa like '%" & Filtruj & "%' or " &

@@ -101,7 +101,8 @@ Partial Public Class Form1
         Dim Dane_Receptura_Select As DataRow() = Dane_Receptura_all.Select("PdR_Domyslna = 1")
         Dim Wybrana_Receptura As Boolean = True
         Dim _dane_surowce As DataTable = Nothing
-        Dim Dane As DataTable = Nothing
+        ' With no default recipe Dane stays an empty table, so the product gets no components.
+        Dim Dane As DataTable = New DataTable
         For Each row_Rec As DataRow In Dane_Receptura_Select
 
           Dane = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select(Select_Surowce_Wyroby, From_Surowce, "(CDN.ProdSkladniki.PdS_PdRId = " & row_Rec("PdR_PdRId") & ") AND (CDN.TwrCeny.TwC_TwCNumer = 1)", "", False, 0)
@@ -124,9 +125,9 @@ Partial Public Class Form1
         ' product quantity divided by the first component's IloscSurowca (rounded to 4 places;
         ' e.g. 50 / 20 = 2.5), 3 an empty list for the materials grid, 4 mandatory delivery
         ' attributes, 5 recipe names, 6 default recipe name, 7 product quantity, 8 zero. A recipe
-        ' with no components, or no default recipe, makes this line throw and the Catch ends the
-        ' whole load.
-        row_gr.Tag = {Dane.Select(), Nothing, Math.Round(row("TrE_IloscJM") / Dane.Rows(0)("IloscSurowca"), 4), Dane_DGV_Surowce, Dodatkowe_Atrybuty, lista_receptur, Dane_Receptura_Select(0)("Nazwa"), row("TrE_IloscJM"), 0}
+        ' with no components, or no default recipe, gives multiplier 1 (the product quantity stands
+        ' in for the recipe's), and no default recipe an empty recipe name.
+        row_gr.Tag = {Dane.Select(), Nothing, Math.Round(row("TrE_IloscJM") / If(Dane.Rows.Count > 0, Dane.Rows(0)("IloscSurowca"), row("TrE_IloscJM")), 4), Dane_DGV_Surowce, Dodatkowe_Atrybuty, lista_receptur, If(Dane_Receptura_Select.Length > 0, Dane_Receptura_Select(0)("Nazwa"), ""), row("TrE_IloscJM"), 0}
 
         '                               0                           1                         2                                       3                           4                               5                                               6                           7              8
       Next

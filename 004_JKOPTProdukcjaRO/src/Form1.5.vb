@@ -166,9 +166,10 @@ Partial Public Class Form1
         'Dodajemy towar jeżeli tytuł jest z pozycji z ręki
         Dim A As New Form2()
         If A.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' CopyToDataTable throws on an empty DataRow array. This works on a copy, and the
-            ' result is stored back into Tag(0) only at the end.
-            Dim Nowa_Tabela As DataTable = CType(DGV_UZ.SelectedRows(0).Tag(0), DataRow()).CopyToDataTable()
+            ' CopyToDataTable throws on an empty DataRow array, so a recipe with no components
+            ' starts from the empty column layout. This works on a copy, and the result is stored
+            ' back into Tag(0) only at the end.
+            Dim Nowa_Tabela As DataTable = If(CType(DGV_UZ.SelectedRows(0).Tag(0), DataRow()).Length > 0, CType(DGV_UZ.SelectedRows(0).Tag(0), DataRow()).CopyToDataTable(), Tabela_Select(" top(0) " & Select_Surowce_Wyroby, From_Surowce))
             Dim Tabela_Towary_Cena As DataTable
             ' Rows(0) of either query throws when the item has no price row or the warehouse
             ' symbol is unknown.

@@ -98,8 +98,9 @@ Private Sub ComboBox_Receptura_SelectedIndexChanged(sender As System.Object, e A
     Dim _ml_wytw As Double = DGV_UZ.SelectedRows(0).Tag(7)
 
     ' The point is turned into a comma before the string is converted to Double, so the conversion
-    ' expects a comma as the decimal separator.
-    Dim _sur_wytl As Double = _dra0(0)("IloscSurowca").ToString.Replace(".", ",")
+    ' expects a comma as the decimal separator. A recipe with no components takes the produced
+    ' quantity instead, so its multiplier is 1.
+    Dim _sur_wytl As Double = If(_dra0.Length > 0, _dra0(0)("IloscSurowca"), _ml_wytw).ToString.Replace(".", ",")
     ' The multiplier is the produced quantity divided by the first component's quantity, rounded
     ' to 4 places. For example, 5 / 2 gives 2.5, and 0.00004 rounds to 0.
     Dim _mlrecmin As Double = Math.Round(_ml_wytw / _sur_wytl, 4)
