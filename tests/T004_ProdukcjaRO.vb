@@ -269,8 +269,12 @@ Public Class T004_ProdukcjaRO
                     Pobierz(f, 0, "-1")
                     Surowiec(f, "S1")
                     _Stan.Add(_Pobrania())
+                    Pobierz(f, 12, "-2")
+                    Surowiec(f, "S2")
+                    Surowiec(f, "S1")
+                    _Stan.Add(_Pobrania())
                 End Sub)
-        Assert.Equal({"10=6;12=0", "10=2.5;12=3"}, _Stan)
+        Assert.Equal({"10=6;12=0", "10=2.5;12=3", "10=2.5;12=0"}, _Stan)
     End Sub
 
     <Fact>

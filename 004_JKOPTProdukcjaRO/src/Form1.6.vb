@@ -11,8 +11,7 @@ Partial Public Class Form1
             If DGV_Cechy.Rows(e.RowIndex).Cells("DGV_Cechy_IloscDoPobrania").Value.ToString.Trim = "" Then DGV_Cechy.Rows(e.RowIndex).Cells("DGV_Cechy_IloscDoPobrania").Value = 0
             If DGV_Cechy.Rows(e.RowIndex).Cells("DGV_Cechy_IloscDoPobrania").Value < 0 Then
                 DGV_Cechy.Rows(e.RowIndex).Cells("DGV_Cechy_IloscDoPobrania").Value = 0
-                ' Returning here leaves the list in Tag(3) unchanged for this item.
-                Exit Sub
+                ' The 0 then goes to the list in Tag(3) below, as a typed 0 does.
             End If
             ' The quantity taken from a batch may not exceed the batch's Ilość.
             If DGV_Cechy.Rows(e.RowIndex).Cells("DGV_Cechy_IloscDoPobrania").Value > DGV_Cechy.Rows(e.RowIndex).Cells("Ilość").Value Then DGV_Cechy.Rows(e.RowIndex).Cells("DGV_Cechy_IloscDoPobrania").Value = DGV_Cechy.Rows(e.RowIndex).Cells("Ilość").Value
