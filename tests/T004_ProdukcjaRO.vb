@@ -303,6 +303,7 @@ Public Class T004_ProdukcjaRO
                                 f.Button_Generuj.PerformClick()
                                 _Lista = Lista(f) & "|" & Tekst(Zasob(d.S1))
                                 Module_JK_Licencja._Czy_Wersja_Demo = False
+                                f.TextBox_Surowce_Filtruj.Text = "s1"
                                 f.Button_Generuj.PerformClick()
                                 _Status = Module_Form_Status.Form_Status_Formatka.RichTextBox_Opis.Text
                                 _Lista &= "|" & Lista(f)
@@ -316,11 +317,11 @@ Public Class T004_ProdukcjaRO
         Dim _RW_A As DataRow = _Dokument("TrN_TypDokumentu = 304 AND TrN_MagZrdId = " & d.MagA), _RW_B As DataRow = _Dokument("TrN_TypDokumentu = 304 AND TrN_MagZrdId = " & d.MagB)
         Dim _PW As DataRow = _Dokument("TrN_TypDokumentu = 303 AND TrN_MagZrdId = " & d.MagB), _RW As DataRow = _Dokument("TrN_TrNID = " & CInt(_Zapis("JK_OPT_Produkcja_RW_TwrID")))
         Assert.Equal({3, CInt(_PW(0))}, {_Dokumenty.Rows.Count, CInt(_Zapis("JK_OPT_Produkcja_PW_TwrID"))})
-        Assert.Equal({"64.5", "40", Tekst(_RW("TrN_RazemNetto"))}, {Tekst(_RW_A("TrN_RazemNetto")), Tekst(_RW_B("TrN_RazemNetto")), Tekst(_PW("TrN_RazemNetto"))})
+        Assert.Equal({"64.5", "40", "104.5"}, {Tekst(_RW_A("TrN_RazemNetto")), Tekst(_RW_B("TrN_RazemNetto")), Tekst(_PW("TrN_RazemNetto"))})
         Assert.Equal({"do: RO/4G/A" & Znacznik & " # " & _PW("TrN_NumerPelny"), "do: RO/4G/A" & Znacznik & " # " & _RW("TrN_NumerPelny")}, {_RW("TrN_Opis"), _PW("TrN_Opis")})
         Dim _Linie = Function(_ID As Integer) String.Join(" ", Baza.SQL("CDN_Firma", "SELECT TrE_TwrId, TrE_IloscJM, TrE_WartoscNetto, (SELECT COUNT(*) FROM CDN.TraSElem WHERE TrS_TrEID = TrE_TrEID) FROM CDN.TraElem " &
                                                                                   "WHERE TrE_TrNId = @p0 ORDER BY TrE_TwrId, TrE_TrEID", _ID).Rows.Cast(Of DataRow).Select(Function(w) String.Join(";", w.ItemArray.Select(AddressOf Tekst))))
-        Assert.Equal({d.S1 & ";6;60;2 " & d.S2 & ";1;2;1 " & d.S2 & ";1;2.5;1", d.S3 & ";4;40;1", d.P & ";4;" & Tekst(_RW("TrN_RazemNetto")) & ";1"},
+        Assert.Equal({d.S1 & ";6;60;2 " & d.S2 & ";1;2;1 " & d.S2 & ";1;2.5;1", d.S3 & ";4;40;1", d.P & ";4;104.5;1"},
                      {_Linie(_RW_A(0)), _Linie(_RW_B(0)), _Linie(_PW(0))})
         Assert.Equal({4D, 8D, 6D, 4D}, {Zasob(d.S1), Zasob(d.S2), Zasob(d.S3), Zasob(d.P)})
         Assert.Equal({"S-X", "80000"}, Baza.SQL("CDN_Firma", "SELECT TsC_Cecha1_Wartosc, TsC_Cecha2_Wartosc FROM CDN.TraSElemCechy INNER JOIN CDN.TraSElem ON TsC_TrSID = TrS_TrSID " &

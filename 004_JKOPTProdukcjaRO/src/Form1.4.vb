@@ -28,6 +28,9 @@ Partial Public Class Form1
             Dim Dok_PW As CDNHlmn.DokumentHaMag
 
 
+            ' Each order's raw materials are read from the components grid, so the component filter
+            ' is cleared first; otherwise the RW would hold only the components it shows.
+            TextBox_Surowce_Filtruj.Text = ""
             DGV_UZ.ClearSelection()
             For Each Wiersz As DataGridViewRow In DGV_UZ.Rows
                 Wiersz.Selected = True
@@ -48,6 +51,9 @@ Partial Public Class Form1
 
 
                         'Generowanie dokumentu RW
+                        ' An order with no raw materials gets no RW, and none from the order before.
+                        Dok_RW = Nothing
+                        Dim Dokumenty_RW As New List(Of Integer)
                         If DGV_Surowce.Rows.Count > 0 Then
                             ' Raw materials come from DGV_Surowce, the same grid for every checked
                             ' order.
@@ -204,6 +210,7 @@ Partial Public Class Form1
                                     Form_Status_Dodaj_Opis("Zapisuję dokument RW do bazy...", False)
                                     JK_OPT_Sesja.save()
                                     lista_mag_Dok_PW_RW.Add({Dok_RW.TypDokumentu, Dok_RW.ID})
+                                    Dokumenty_RW.Add(Dok_RW.ID)
                                     Form_Status_Dodaj_Opis("#ZZapisałem dokument RW (" & Dok_RW.NumerPelny & ") do bazy.", False)
 
                                 Catch ex As Exception
@@ -366,16 +373,18 @@ Partial Public Class Form1
                             If RadioButton_CenaCennik.Checked Then
                                 oo()
                             Else
-                                ' The PW net value is copied from the RW net total in cdn.tranag.
-                                ' Dok_RW is the RW saved last in the warehouse loop, so with
-                                ' several warehouses only that one's total is read. Rows(0)
-                                ' expects that RW to exist.
-                                Dim dod_tabela_dok_pw As DataTable = Tabela_Select(" trn_razemnetto", "cdn.tranag", "trn_trnid = " & Dok_RW.ID, "", False, 0)
-                                Dim kwota_dok_pw As Double = dod_tabela_dok_pw.Rows(0).Item("trn_razemnetto")
+                                ' The PW net value is the sum of the RW net totals in cdn.tranag,
+                                ' over every RW saved for this order (one per warehouse); 0 when
+                                ' the order has no raw materials.
+                                Dim kwota_dok_pw As Double = 0
+                                For Each ID_RW As Integer In Dokumenty_RW
+                                    Dim dod_tabela_dok_pw As DataTable = Tabela_Select(" trn_razemnetto", "cdn.tranag", "trn_trnid = " & ID_RW, "", False, 0)
+                                    kwota_dok_pw += dod_tabela_dok_pw.Rows(0).Item("trn_razemnetto")
+                                Next
                                 Form_Status_Dodaj_Opis("#P      Wartość z RW: " & kwota_dok_pw, False)
                                 Dim ilość_RO As Double = Wiersz.Tag(2)
                                 Form_Status_Dodaj_Opis("#P      Ilość z RO: " & ilość_RO, False)
-                                Dim przelicznik_receptury As Double = CType(Wiersz.Tag(0), DataRow())(0).Item("Iloscsurowca")
+                                Dim przelicznik_receptury As Double = CType(Wiersz.Tag(0), DataRow()).Select(Function(w) w.Item("Iloscsurowca")).FirstOrDefault()
                                 Form_Status_Dodaj_Opis("#P      przelicznik receptury: " & przelicznik_receptury, False)
                                 Pozycja_Pw.WartoscNetto = kwota_dok_pw
                                 Form_Status_Dodaj_Opis("    Pozycja_PW.CenaT = " & Pozycja_Pw.CenaT, False)
@@ -410,7 +419,7 @@ Partial Public Class Form1
                             ' The cross-references are written after both saves and reach the
                             ' database with the save that follows. Each one has its own Try, so a
                             ' failure here only logs and does not stop the order.
-                            Dok_PW.Uwagi = "do: " & DGV_UZ.SelectedRows(0).Cells("DGV_UZ_NumerPelny").Value & " # " & Dok_RW.NumerPelny
+                            Dok_PW.Uwagi = "do: " & DGV_UZ.SelectedRows(0).Cells("DGV_UZ_NumerPelny").Value & " # " & Dok_RW?.NumerPelny
                         Catch ex As Exception
                             If IsNothing(ex.InnerException) = False Then
                                 Form_Status_Dodaj_Opis("#CBłąd: " & ex.Message & " " & ex.InnerException.Message, False)
@@ -419,7 +428,7 @@ Partial Public Class Form1
                             End If
                         End Try
                         Try
-                            Dok_RW.Uwagi = "do: " & DGV_UZ.SelectedRows(0).Cells("DGV_UZ_NumerPelny").Value & " # " & Dok_PW.NumerPelny
+                            If Dok_RW IsNot Nothing Then Dok_RW.Uwagi = "do: " & DGV_UZ.SelectedRows(0).Cells("DGV_UZ_NumerPelny").Value & " # " & Dok_PW.NumerPelny
                         Catch ex As Exception
                             If IsNothing(ex.InnerException) = False Then
                                 Form_Status_Dodaj_Opis("#CBłąd: " & ex.Message & " " & ex.InnerException.Message, False)
@@ -429,9 +438,10 @@ Partial Public Class Form1
                         End Try
 
 
-                        ' The relation is created only when the registry value is Tak. The
-                        ' recordset carries a single ID column holding the PW document ID.
-                        If JK_Rejestry.Rejestr_Odczytaj("Wiązać dokumenty <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" Then
+                        ' The relation is created only when the registry value is Tak and the
+                        ' order has an RW. The recordset carries a single ID column holding the
+                        ' PW document ID.
+                        If JK_Rejestry.Rejestr_Odczytaj("Wiązać dokumenty <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" AndAlso Dok_RW IsNot Nothing Then
 
                             Dim kon_Relacja_Rw_Pw As CDNHlmn.SerwisHaMag = JK_OPT_Sesja.CreateObject("CDN.SerwisHaMag")
                             Dim Z_Rel As ADODB.Recordset = JK_OPT_Sesja.CreateObject("ADODB.Recordset")
@@ -446,8 +456,8 @@ Partial Public Class Form1
 
                         ' One row is written per generated order, with count 1, the order, product
                         ' and TreID values, and the RW and PW document IDs. With several
-                        ' warehouses, the RW ID is the one saved last.
-                        Tabela_WykonajPolecenie("insert into JK_OPT_Produkcja_RO (JK_OPT_Produkcja_RO_TrnID, JK_OPT_Produkcja_RO_TwrID, JK_OPT_Produkcja_RO_IleGenerowan, JK_OPT_Produkcja_RO_TreID, JK_OPT_Produkcja_RW_TwrID, JK_OPT_Produkcja_PW_TwrID) values (" & Wiersz.Cells("DGV_UZ_TrnID").Value & ", " & Wiersz.Cells("DGV_UZ_TwrID").Value & ", 1, " & Wiersz.Cells("DGV_UZ_TreID").Value & ", " & Dok_RW.ID & ", " & Dok_PW.ID & ")", False, 0)
+                        ' warehouses, the RW ID is the one saved last; with no RW it is 0.
+                        Tabela_WykonajPolecenie("insert into JK_OPT_Produkcja_RO (JK_OPT_Produkcja_RO_TrnID, JK_OPT_Produkcja_RO_TwrID, JK_OPT_Produkcja_RO_IleGenerowan, JK_OPT_Produkcja_RO_TreID, JK_OPT_Produkcja_RW_TwrID, JK_OPT_Produkcja_PW_TwrID) values (" & Wiersz.Cells("DGV_UZ_TrnID").Value & ", " & Wiersz.Cells("DGV_UZ_TwrID").Value & ", 1, " & Wiersz.Cells("DGV_UZ_TreID").Value & ", " & If(Dok_RW?.ID, 0) & ", " & Dok_PW.ID & ")", False, 0)
                         oo()
 
                         'END DOKUMENT PW
