@@ -270,8 +270,8 @@ Partial Public Class Form1
                             Dim Dostawa_Wyrobu As CDNHlmn.DostawaElemClass = Dostawy.AddNew
                             Pozycja_Pw.UstawDostawy()
                             ' Each attribute row is matched against the ten slots by DeA_DeAId. A
-                            ' failure on one row is swallowed, so the other attributes still fill
-                            ' and the PW is still saved.
+                            ' failure on one row is reported in the status window, and the other
+                            ' attributes still fill and the PW is still saved.
                             For Each Wier As DataRow In Tabela_Dostaw_Wyrobu.Rows
                                 Try
                                     If Dostawa_Wyrobu.Cecha1_DeAId = Wier("DeA_DeAId") Then
@@ -360,6 +360,7 @@ Partial Public Class Form1
                                     End If
 
                                 Catch ex As Exception
+                                    Form_Status_Dodaj_Opis("#CBłąd cechy " & Wier("DeA_Kod") & ": " & ex.Message, False)
                                     oo()
                                 End Try
                             Next
@@ -438,27 +439,45 @@ Partial Public Class Form1
                         End Try
 
 
-                        ' The relation is created only when the registry value is Tak and the
-                        ' order has an RW. The recordset carries a single ID column holding the
-                        ' PW document ID.
-                        If JK_Rejestry.Rejestr_Odczytaj("Wiązać dokumenty <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" AndAlso Dok_RW IsNot Nothing Then
+                        Try
+                            ' The relation is created only when the registry value is Tak and the
+                            ' order has an RW. The recordset carries a single ID column holding the
+                            ' PW document ID, and is closed once the relation has it.
+                            If JK_Rejestry.Rejestr_Odczytaj("Wiązać dokumenty <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" AndAlso Dok_RW IsNot Nothing Then
 
-                            Dim kon_Relacja_Rw_Pw As CDNHlmn.SerwisHaMag = JK_OPT_Sesja.CreateObject("CDN.SerwisHaMag")
-                            Dim Z_Rel As ADODB.Recordset = JK_OPT_Sesja.CreateObject("ADODB.Recordset")
-                            Z_Rel.Open("select ID= " & Dok_PW.ID, JK_OPT_Sesja.Connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
-                            Dok_RW.DodajRelacje(Z_Rel, 0, 304, 0, Dok_PW.ID)
+                                Dim kon_Relacja_Rw_Pw As CDNHlmn.SerwisHaMag = JK_OPT_Sesja.CreateObject("CDN.SerwisHaMag")
+                                Dim Z_Rel As ADODB.Recordset = JK_OPT_Sesja.CreateObject("ADODB.Recordset")
+                                Z_Rel.Open("select ID= " & Dok_PW.ID, JK_OPT_Sesja.Connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
+                                Dok_RW.DodajRelacje(Z_Rel, 0, 304, 0, Dok_PW.ID)
+                                Z_Rel.Close()
 
-                        End If
+                            End If
 
-                        JK_OPT_Sesja.save()
-                        oo()
+                            JK_OPT_Sesja.save()
+                            oo()
 
 
-                        ' One row is written per generated order, with count 1, the order, product
-                        ' and TreID values, and the RW and PW document IDs. With several
-                        ' warehouses, the RW ID is the one saved last; with no RW it is 0.
-                        Tabela_WykonajPolecenie("insert into JK_OPT_Produkcja_RO (JK_OPT_Produkcja_RO_TrnID, JK_OPT_Produkcja_RO_TwrID, JK_OPT_Produkcja_RO_IleGenerowan, JK_OPT_Produkcja_RO_TreID, JK_OPT_Produkcja_RW_TwrID, JK_OPT_Produkcja_PW_TwrID) values (" & Wiersz.Cells("DGV_UZ_TrnID").Value & ", " & Wiersz.Cells("DGV_UZ_TwrID").Value & ", 1, " & Wiersz.Cells("DGV_UZ_TreID").Value & ", " & If(Dok_RW?.ID, 0) & ", " & Dok_PW.ID & ")", False, 0)
-                        oo()
+                            ' One row is written per generated order, with count 1, the order, product
+                            ' and TreID values, and the RW and PW document IDs. With several
+                            ' warehouses, the RW ID is the one saved last; with no RW it is 0.
+                            Tabela_WykonajPolecenie("insert into JK_OPT_Produkcja_RO (JK_OPT_Produkcja_RO_TrnID, JK_OPT_Produkcja_RO_TwrID, JK_OPT_Produkcja_RO_IleGenerowan, JK_OPT_Produkcja_RO_TreID, JK_OPT_Produkcja_RW_TwrID, JK_OPT_Produkcja_PW_TwrID) values (" & Wiersz.Cells("DGV_UZ_TrnID").Value & ", " & Wiersz.Cells("DGV_UZ_TwrID").Value & ", 1, " & Wiersz.Cells("DGV_UZ_TreID").Value & ", " & If(Dok_RW?.ID, 0) & ", " & Dok_PW.ID & ")", False, 0)
+                            oo()
+
+                        Catch ex As Exception
+
+                            If IsNothing(ex.InnerException) = False Then
+                                Form_Status_Dodaj_Opis("#CBłąd: " & ex.Message & " " & ex.InnerException.Message, False)
+                            Else
+                                Form_Status_Dodaj_Opis("#CBłąd: " & ex.Message, False)
+                            End If
+
+                            ' Same exit as an RW or PW failure: the documents saved for this order
+                            ' stay.
+                            Wylogowanie()
+                            Me.Enabled = True
+                            Exit Sub
+
+                        End Try
 
                         'END DOKUMENT PW
 
