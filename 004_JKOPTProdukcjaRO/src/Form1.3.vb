@@ -227,8 +227,9 @@ Partial Public Class Form1
     row_gr.Cells("DGV_Surowce_Wartosc").Value = Math.Round(IIf(row_gr.Cells("DGV_Surowce_CenaZreki").Value > 0, row_gr.Cells("DGV_Surowce_CenaZreki").Value, row_gr.Cells("DGV_Surowce_Cena").Value) * IIf(row_gr.Cells("DGV_Surowce_IloscZreki").Value > 0, row_gr.Cells("DGV_Surowce_IloscZreki").Value, row_gr.Cells("DGV_Surowce_Ilosc").Value), 2, MidpointRounding.AwayFromZero)
 
     For Each row As DataRow In Select_Dane
-      ' Only the first row with this raw material ID is updated.
-      If row("PdS_TwrId") = row_gr.Cells("DGV_Surowce_id").Value Then
+      ' Only the edited row, found by its _ROW_ID_, is updated, so a raw material listed twice
+      ' keeps each row's own values.
+      If row("_ROW_ID_") = row_gr.Cells("DGV_Surowce_ROWid").Value Then
         row("IloscZreki") = CDbl(row_gr.Cells("DGV_Surowce_IloscZreki").Value.ToString.Replace(".", ",").Replace(" ", ""))
         row("CenaZreki") = CDbl(row_gr.Cells("DGV_Surowce_CenaZreki").Value.ToString.Replace(".", ",").Replace(" ", ""))
         row.AcceptChanges()
