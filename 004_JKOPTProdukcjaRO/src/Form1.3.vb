@@ -125,9 +125,9 @@ Partial Public Class Form1
         ' product quantity divided by the first component's IloscSurowca (rounded to 4 places;
         ' e.g. 50 / 20 = 2.5), 3 an empty list for the materials grid, 4 mandatory delivery
         ' attributes, 5 recipe names, 6 default recipe name, 7 product quantity, 8 zero. A recipe
-        ' with no components, or no default recipe, gives multiplier 1 (the product quantity stands
-        ' in for the recipe's), and no default recipe an empty recipe name.
-        row_gr.Tag = {Dane.Select(), Nothing, Math.Round(row("TrE_IloscJM") / If(Dane.Rows.Count > 0, Dane.Rows(0)("IloscSurowca"), row("TrE_IloscJM")), 4), Dane_DGV_Surowce, Dodatkowe_Atrybuty, lista_receptur, If(Dane_Receptura_Select.Length > 0, Dane_Receptura_Select(0)("Nazwa"), ""), row("TrE_IloscJM"), 0}
+        ' with no components, or no default recipe, gives multiplier 1, and no default recipe an
+        ' empty recipe name.
+        row_gr.Tag = {Dane.Select(), Nothing, If(Dane.Rows.Count > 0, Math.Round(row("TrE_IloscJM") / Dane.Rows(0)("IloscSurowca"), 4), 1), Dane_DGV_Surowce, Dodatkowe_Atrybuty, lista_receptur, If(Dane_Receptura_Select.Length > 0, Dane_Receptura_Select(0)("Nazwa"), ""), row("TrE_IloscJM"), 0}
 
         '                               0                           1                         2                                       3                           4                               5                                               6                           7              8
       Next
