@@ -99,7 +99,7 @@ Public Class Form1
         DGV_Dok.AutoGenerateColumns = False
 
 
-        JK_Bibliotekax_4.module_jk_progres.JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
+        JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
 
         DGV_Dok.Visible = False
         DGV_Dok.DataSource = Nothing
@@ -114,7 +114,7 @@ Public Class Form1
 
         DGV_Dok.Visible = True
         DGV_Dok.Refresh()
-        JK_Bibliotekax_4.module_jk_progres.JK_Progres_Ukryj(JK_Progres)
+        JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
 
     End Sub
 
@@ -136,7 +136,7 @@ Public Class Form1
         ' file was chosen".
         If OpenFileDialog1.FileName <> "*.xls" And OpenFileDialog1.FileName <> "*.xlsx" Then
 
-            JK_Bibliotekax_4.module_jk_progres.JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
+            JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
 
 
             Try
@@ -174,13 +174,13 @@ Public Class Form1
                 My.Application.DoEvents()
 
             Catch ex As Exception
-                JK_Bibliotekax_4.module_jk_progres.JK_Progres_Ukryj(JK_Progres)
+                JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
                 JK_Komunikat(0, 1, "Błąd", ex.Message, "", 0, "", 5, True, -1, DialogResult.OK)
                 Button_Zapisz.Text = "Rozpocznij import"
             End Try
 
 
-            JK_Bibliotekax_4.module_jk_progres.JK_Progres_Ukryj(JK_Progres)
+            JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
 
         End If
 
@@ -200,7 +200,7 @@ Public Class Form1
         If OpenFileDialog1.FileName <> "*.csv" Then
 
 
-            JK_Bibliotekax_4.module_jk_progres.JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
+            JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
 
             Try
 
@@ -238,11 +238,11 @@ Public Class Form1
                 My.Application.DoEvents()
 
             Catch ex As Exception
-                JK_Bibliotekax_4.module_jk_progres.JK_Progres_Ukryj(JK_Progres)
+                JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
                 JK_Komunikat(0, 1, "Błąd", ex.Message, "", 0, "", 5, True, -1, DialogResult.OK)
                 Button_Zapisz.Text = "Rozpocznij import"
             End Try
-            JK_Bibliotekax_4.module_jk_progres.JK_Progres_Ukryj(JK_Progres)
+            JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
         End If
 
     End Sub
