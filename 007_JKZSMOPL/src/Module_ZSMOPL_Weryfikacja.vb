@@ -24,11 +24,11 @@ Module Module_ZSMOPL_Weryfikacja
             ' fail.
             _BindingElementX.EnableUnsecuredResponse = True
             'Codowanie komunikatu
-            Dim _MessageEncodder121 As ServiceModel.Channels.TextMessageEncodingBindingElement = New ServiceModel.Channels.TextMessageEncodingBindingElement()
+            Dim _TextMessageEncoding As ServiceModel.Channels.TextMessageEncodingBindingElement = New ServiceModel.Channels.TextMessageEncodingBindingElement()
             ' MessageVersion.Soap11 is SOAP 1.1 with no WS-Addressing headers.
-            _MessageEncodder121.MessageVersion = ServiceModel.Channels.[MessageVersion].Soap11
+            _TextMessageEncoding.MessageVersion = ServiceModel.Channels.[MessageVersion].Soap11
             ' The text encoder is wrapped, and only the wrapper is added to the binding.
-            Dim _MessageEncodder11 As New CustomMessageEncoderBindingElement(_MessageEncodder121)
+            Dim _MessageEncoding As New CustomMessageEncoderBindingElement(_TextMessageEncoding)
             'Transport
             Dim _HTTPTransport As New ServiceModel.Channels.HttpsTransportBindingElement
             ' TLS does not send the certificate; the client is identified by the message
@@ -39,7 +39,7 @@ Module Module_ZSMOPL_Weryfikacja
             ' Order matters: security first, then the encoder, with transport last, as a
             ' CustomBinding requires.
             smev_12_wsHttpBinding.Elements.Add(_BindingElementX)
-            smev_12_wsHttpBinding.Elements.Add(_MessageEncodder11)
+            smev_12_wsHttpBinding.Elements.Add(_MessageEncoding)
             smev_12_wsHttpBinding.Elements.Add(_HTTPTransport)
 
             'Certyfikat
