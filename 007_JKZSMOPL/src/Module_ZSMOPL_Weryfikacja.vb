@@ -13,16 +13,16 @@ Module Module_ZSMOPL_Weryfikacja
     Public Sub Ustaw_Polaczenie_Weryfikacja_Komunikatu()
         Try
             'Technika dostępu relacyjnego
-            Dim _BindingElementX As ServiceModel.Channels.SecurityBindingElement
+            Dim _SecurityBindingElement As ServiceModel.Channels.SecurityBindingElement
             ' The request is signed with the client certificate using the WS-Security 1.0 / Basic
             ' Security Profile 1.0 message security version.
-            _BindingElementX = ServiceModel.Channels.SecurityBindingElement.CreateMutualCertificateBindingElement(ServiceModel.MessageSecurityVersion.WSSecurity10WSTrustFebruary2005WSSecureConversationFebruary2005WSSecurityPolicy11BasicSecurityProfile10)
-            _BindingElementX.MessageSecurityVersion = ServiceModel.MessageSecurityVersion.WSSecurity10WSTrustFebruary2005WSSecureConversationFebruary2005WSSecurityPolicy11BasicSecurityProfile10
+            _SecurityBindingElement = ServiceModel.Channels.SecurityBindingElement.CreateMutualCertificateBindingElement(ServiceModel.MessageSecurityVersion.WSSecurity10WSTrustFebruary2005WSSecureConversationFebruary2005WSSecurityPolicy11BasicSecurityProfile10)
+            _SecurityBindingElement.MessageSecurityVersion = ServiceModel.MessageSecurityVersion.WSSecurity10WSTrustFebruary2005WSSecureConversationFebruary2005WSSecurityPolicy11BasicSecurityProfile10
             ' No timestamp is added to the outgoing security header.
-            _BindingElementX.IncludeTimestamp = False
+            _SecurityBindingElement.IncludeTimestamp = False
             ' Replies without a security header are accepted, so unsigned status responses do not
             ' fail.
-            _BindingElementX.EnableUnsecuredResponse = True
+            _SecurityBindingElement.EnableUnsecuredResponse = True
             'Codowanie komunikatu
             Dim _TextMessageEncoding As ServiceModel.Channels.TextMessageEncodingBindingElement = New ServiceModel.Channels.TextMessageEncodingBindingElement()
             ' MessageVersion.Soap11 is SOAP 1.1 with no WS-Addressing headers.
@@ -35,12 +35,12 @@ Module Module_ZSMOPL_Weryfikacja
             ' signature.
             _HTTPTransport.RequireClientCertificate = False
             'Właściwy Binding
-            Dim smev_12_wsHttpBinding As New ServiceModel.Channels.CustomBinding()
+            Dim _CustomBinding As New ServiceModel.Channels.CustomBinding()
             ' Order matters: security first, then the encoder, with transport last, as a
             ' CustomBinding requires.
-            smev_12_wsHttpBinding.Elements.Add(_BindingElementX)
-            smev_12_wsHttpBinding.Elements.Add(_MessageEncoding)
-            smev_12_wsHttpBinding.Elements.Add(_HTTPTransport)
+            _CustomBinding.Elements.Add(_SecurityBindingElement)
+            _CustomBinding.Elements.Add(_MessageEncoding)
+            _CustomBinding.Elements.Add(_HTTPTransport)
 
             'Certyfikat
             Dim cert = New System.Security.Cryptography.X509Certificates.X509Certificate2(Plik_certyfikatu, Haslo_do_certyfikatu)
@@ -50,7 +50,7 @@ Module Module_ZSMOPL_Weryfikacja
             Dim ea = New ServiceModel.EndpointAddress(New Uri(Rejestr_Odczytaj("Adres usługi statusu komunikatu", False)), ServiceModel.EndpointIdentity.CreateDnsIdentity(spn), New ServiceModel.Channels.AddressHeader(-1) {})
 
             ' Ustawiam poprawnie klienta na podstawie ustawień
-            _StatusKomunikatuDMZClient = New StatusKomunikatuDMZClient(smev_12_wsHttpBinding, ea)
+            _StatusKomunikatuDMZClient = New StatusKomunikatuDMZClient(_CustomBinding, ea)
             ' Messages are signed but not encrypted.
             _StatusKomunikatuDMZClient.Endpoint.Contract.ProtectionLevel = Net.Security.ProtectionLevel.Sign
             _StatusKomunikatuDMZClient.ChannelFactory.Credentials.ClientCertificate.Certificate = cert
