@@ -38,12 +38,12 @@ Module GenerujDokumenty
         If _Pokazuj_Status = True Then JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("Rozpoczynam logowanie do Optimy...")
 
         Try
-            Program_Login = CStr(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Nakladka_Operator", False))
-            Program_Haslo = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Kr(CStr(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Nakladka_Haslo", False)), False)
+            Program_Login = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Nakladka_Operator", False)
+            Program_Haslo = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Kr(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Nakladka_Haslo", False), False)
             _Baza = ""
             ' This strips the "CDN_" prefix, so "CDN_Firma" becomes "Firma". The match is
             ' case-sensitive.
-            _Baza = Replace(CStr(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Serwer_Baza_Akronim", False)), "CDN_", "")
+            _Baza = Replace(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Serwer_Baza_Akronim", False), "CDN_", "")
 
             'utworzenie obiektu Optimy
             CDN_Application = New CDNBase.Application
@@ -257,7 +257,7 @@ Module GenerujDokumenty
                         IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów", False).ToString.Trim <> "", " where " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów", False).ToString.Trim, "")
 
 
-            Dim _DTE As DataTable = CType(JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader(_SQL_1), DataTable)
+            Dim _DTE As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader(_SQL_1)
             If _DTE.Rows.Count > 0 Then
                 If JK_Bibliotekax_4.JK_Module1._Bledy_Ostatni_Komunikat = "" Then
 
