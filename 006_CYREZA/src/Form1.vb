@@ -8,7 +8,7 @@ Public Class Form1
     Public _load As Boolean = True
     Public demo As Boolean
 
-    Private Sub Form_Fiskal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         JK_Status_Bar.Visible = True
         TSL_Status.Visible = True
         demo = JK_Bibliotekax_4.Module_JK_Licencja._Czy_Wersja_Demo
@@ -181,7 +181,7 @@ Public Class Form1
         Rejestr_Zapisz("Interwal", NumericUpDown1.Value.ToString, False)
     End Sub
 
-    Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer_Czas_Do.Tick
+    Private Sub Timer_Czas_Do_Tick(sender As Object, e As EventArgs) Handles Timer_Czas_Do.Tick
         Label_kolejne.Text = "Kojejne generowanie za " & __czas & " sekund."
         __czas -= 1
         Label_kolejne.Refresh()
