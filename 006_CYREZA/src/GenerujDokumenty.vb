@@ -299,12 +299,12 @@ Module GenerujDokumenty
 
                             Dim _SerwisHaMag As CDNHlmn.SerwisHaMag = Sesja.CreateObject("CDN.SerwisHaMag")
 
-                            Dim _rswsXL As ADODB.Recordset
-                            _rswsXL = Sesja.CreateObject("ADODB.Recordset")
+                            Dim _rsDokumenty As ADODB.Recordset
+                            _rsDokumenty = Sesja.CreateObject("ADODB.Recordset")
                             If _Pokazuj_Status = True Then JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("Wysyłam polecenie generowania do API...")
                             ' This one-row recordset holds the receipt's ID. It is the document
                             ' list passed to AgregujDokumenty2.
-                            _rswsXL.Open("select ID= " & Dokument.ID, Sesja.Connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
+                            _rsDokumenty.Open("select ID= " & Dokument.ID, Sesja.Connection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
 
                             ' *** AgregujDokumenty2 ***
                             ' msg			- komunikat
@@ -313,11 +313,11 @@ Module GenerujDokumenty
                             Dim sukces_agr, blad_agr, msg As Integer
                             ' 306 is the same type used in the relation filters. The warehouse
                             ' comes from the query row's MagID.
-                            _SerwisHaMag.AgregujDokumenty2(Dokument.TypDokumentu, _rswsXL, _
+                            _SerwisHaMag.AgregujDokumenty2(Dokument.TypDokumentu, _rsDokumenty, _
                                     _DataRow.Item("MagID"), _
                                     306, _
                                     sukces_agr, blad_agr, msg)
-                            _rswsXL.Close()
+                            _rsDokumenty.Close()
                             ' A document the aggregation failed on is an error of this receipt:
                             ' nothing is saved or deleted, and the Catch below reports it.
                             If blad_agr > 0 Then Throw New Exception("AgregujDokumenty2: błędów " & blad_agr & ", komunikat " & msg)
