@@ -380,7 +380,6 @@ Module JK_CDNXL
                 If ret = 0 Then Wynik = ID
             End If
         Catch ex As Exception
-            Dim Wynik2 = 0
             JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd (JK_XLDodajKNT): " & ex.Message, False, "")
             Wynik = -1
         End Try
