@@ -140,7 +140,7 @@ Public Class Form1
 
         ' Quotes in the company name are doubled for the SQL literal. If several rows match, the
         ' highest Frm_GidNumer wins. With no match the GID fields keep their prior values.
-        Dim _DT As DataTable = Tabela_Select(" top(1) Frm_GidFirma, Frm_GidNumer, Frm_NIP", "CDN.Firma", "(Frm_Nazwa1 = '" & Replace(JK_Rejestry.Rejestr_Odczytaj("Nazwa firmy", False).ToString, "'", "''") & "')", " Frm_GidNumer DESC", False, 0)
+        Dim _DT As DataTable = Tabela_Select(" top(1) Frm_GidFirma, Frm_GidNumer, Frm_NIP", "CDN.Firma", "(Frm_Nazwa1 = '" & Replace(JK_Rejestry.Rejestr_Odczytaj("Nazwa firmy", False), "'", "''") & "')", " Frm_GidNumer DESC", False, 0)
 
         If _DT.Rows.Count > 0 Then
             ' Dashes and spaces are stripped, e.g. "123-456-78-90" becomes "1234567890".

@@ -78,8 +78,8 @@ Module JK_CDNXL
 
             ' The login below runs with the working directory set to the path read from the
             ' registry. Trim drops surrounding spaces.
-            System.Environment.CurrentDirectory = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Ścieżka do XL-a", False).ToString().Trim()
-            My.Computer.FileSystem.CurrentDirectory = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Ścieżka do XL-a", False).ToString().Trim()
+            System.Environment.CurrentDirectory = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Ścieżka do XL-a", False).Trim()
+            My.Computer.FileSystem.CurrentDirectory = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Ścieżka do XL-a", False).Trim()
 
             ' Resetting first means a failed login leaves 0 here, not the handle of an earlier
             ' session.
