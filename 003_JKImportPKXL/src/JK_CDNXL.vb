@@ -316,18 +316,18 @@ Module JK_CDNXL
     '-----------------------
     Function Pierwszy_wolny_rekord() As Integer
         Dim rowIndex As Int64 = 2
-        Dim GidNumer As Integer
+        Dim NumerWiersza As Integer
 
         Do
             ' The first free row is the one after the sheet's last row (row 1 is the header).
             If rowIndex - 2 >= _DataTable.Rows.Count Then
-                GidNumer = Int(rowIndex)
+                NumerWiersza = Int(rowIndex)
                 Exit Do
             End If
             rowIndex += 1
         Loop
 
-        Pierwszy_wolny_rekord = GidNumer
+        Pierwszy_wolny_rekord = NumerWiersza
     End Function
     Sub DodajPozycje()
         Dim ostatnia_kom As Int64 = Pierwszy_wolny_rekord()
