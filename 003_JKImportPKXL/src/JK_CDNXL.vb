@@ -389,9 +389,9 @@ Module JK_CDNXL
     End Function
     '-----------
     Public Sub Przeksztalc_ZS()
-        Dim x1 As Boolean
-        x1 = LogowanieAutomatyczne_XL()
-        If x1 = True Then
+        Dim Zalogowano As Boolean
+        Zalogowano = LogowanieAutomatyczne_XL()
+        If Zalogowano = True Then
             ' The order matters. The positions and the close both depend on IDDokumentu from the
             ' header step, so they run only when the header was added.
             DodajNaglowek()
