@@ -677,8 +677,6 @@ Public Module Module_JK_Funkcje
     ''' <returns>Zwraca zmieniony tekst.</returns>
     ''' <remarks></remarks>
     Public Function JK_Konwertuj_Tekst(ByVal format_we As Standard_Znakow, ByVal format_wy As Standard_Znakow, ByVal tekst As String) As String
-        Dim _Oryginal As String = tekst
-        Dim _tekst As String = tekst
         ' The three tables are parallel, 18 codes each; the same index stands for the same letter
         ' in each standard.
         Dim _esc_latin2 As Integer() = New Integer() { _
@@ -700,14 +698,12 @@ Public Module Module_JK_Funkcje
                             Return tekst
                         Case Standard_Znakow.Windows1250
                             Dim wynik As String = ""
-                            For Each c As Char In _tekst.ToCharArray
-                                Dim z = Asc(c)
+                            For Each c As Char In tekst.ToCharArray
                                 ' A character whose code is in _esc_win1250 is replaced by the
                                 ' code at the same index of _esc_latin2; others are copied. Asc
                                 ' uses the system ANSI code page.
                                 If Array.IndexOf(_esc_win1250, Asc(c)) > -1 Then
-                                    Dim x2 = Chr(_esc_latin2(Array.IndexOf(_esc_win1250, Asc(c))))
-                                    wynik &= x2
+                                    wynik &= Chr(_esc_latin2(Array.IndexOf(_esc_win1250, Asc(c))))
                                 Else
                                     wynik &= c
                                 End If
