@@ -618,7 +618,6 @@ Public Module Module_JK_Funkcje
     Public Function Komunikat_Podziel(ByVal _Tekst As String, Optional ByVal _Znak_Podzialu As String = "|") As String
         Dim Znak As Integer
         Dim Starter As Integer
-        Dim Komunikat As String = ""
 
         _Tekst = _Tekst.Trim
         Dim wol As Integer = _Tekst.Length
@@ -643,8 +642,7 @@ Public Module Module_JK_Funkcje
         z &= _Znak_Podzialu & _Tekst
 
         ' Line breaks become "|" even when a different separator was given.
-        Komunikat = Replace(z, vbNewLine, "|")
-        Return Komunikat
+        Return Replace(z, vbNewLine, "|")
     End Function
 
     Public Sub oo()
