@@ -340,7 +340,7 @@ Public Module Module_JK_Funkcje
             ' Passing -1 as both minimum and maximum asks Windows to remove as many pages as
             ' possible from the working set. Its Boolean result is not checked, so True is
             ' returned whenever the call completes.
-            SetProcessWorkingSetSize(objCurrentProcess.Handle.ToInt64, -1, -1)
+            SetProcessWorkingSetSize(objCurrentProcess.Handle, -1, -1)
             Return True
         Catch e As Exception
             Return False
@@ -775,13 +775,13 @@ Public Module Module_JK_Funkcje
                 ' The two characters right before the digits are checked, assuming the digits come
                 ' last: "PL123" has length 5 and 3 digits, so Mid starts at 1 and reads "PL". A
                 ' lower-case "pl" is found as well.
-                If Array.IndexOf(_SymboleKraju, Mid(_CleanNIP.ToString, _dlugoscNIP - _DlugoscDozolonego - 1, 2).ToUpper) > -1 Then
-                    _DozolonyZnak = Mid(_CleanNIP.ToString, _dlugoscNIP - _DlugoscDozolonego - 1, 2).ToUpper & _DozolonyZnak
+                If Array.IndexOf(_SymboleKraju, Mid(_CleanNIP, _dlugoscNIP - _DlugoscDozolonego - 1, 2).ToUpper) > -1 Then
+                    _DozolonyZnak = Mid(_CleanNIP, _dlugoscNIP - _DlugoscDozolonego - 1, 2).ToUpper & _DozolonyZnak
                 End If
             End If
             Return (_DozolonyZnak.Trim)
         Else
-            Return _CleanNIP.ToString
+            Return _CleanNIP
         End If
     End Function
 
