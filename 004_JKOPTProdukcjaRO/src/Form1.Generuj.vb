@@ -71,7 +71,7 @@ Partial Public Class Form1
                             ' warehouses and earlier orders stay in the database.
                             For Each Mag As String In Lista
                                 Try
-                                    Dim Dok_PW_RO_ As New OP_KASBOLib.Numerator
+                                    Dim Numerator_RW As New OP_KASBOLib.Numerator
 
                                     Form_Status_Dodaj_Opis("Zakładam dokument RW...", False)
                                     'Dodanie naglowka dok mag
@@ -85,8 +85,8 @@ Partial Public Class Form1
                                     ' passes 304 for the RW.
                                     Dok_RW.Rodzaj = 304000
                                     Dok_RW.TypDokumentu = 304
-                                    Dok_PW_RO_ = Dok_RW.Numerator
-                                    Dok_PW_RO_.DefinicjaDokumentu = CType(Seria_RW, CDNHeal.DefinicjaDokumentu)
+                                    Numerator_RW = Dok_RW.Numerator
+                                    Numerator_RW.DefinicjaDokumentu = CType(Seria_RW, CDNHeal.DefinicjaDokumentu)
                                     Dok_RW.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_KntID= 1")
                                     Dim Magazyn_RW As MagazynClass = JK_OPT_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol='" & Mag.Replace("'", "''") & "'")
                                     Dok_RW.MagazynZrodlowyID = Magazyn_RW.ID
@@ -235,7 +235,7 @@ Partial Public Class Form1
                         Try
                             'Generowanie dokumentu PW
 
-                            Dim Dok_PW_RO As New OP_KASBOLib.Numerator
+                            Dim Numerator_PW As New OP_KASBOLib.Numerator
 
                             Form_Status_Dodaj_Opis("Zakładam dokument PW...", False)
 
@@ -246,8 +246,8 @@ Partial Public Class Form1
                             Dok_PW.DataWys = Format(Now, "yyyy-MM-dd")
                             Dok_PW.Rodzaj = 303000
                             Dok_PW.TypDokumentu = 303
-                            Dok_PW_RO = Dok_PW.Numerator
-                            Dok_PW_RO.DefinicjaDokumentu = CType(Seria_PW, CDNHeal.DefinicjaDokumentu)
+                            Numerator_PW = Dok_PW.Numerator
+                            Numerator_PW.DefinicjaDokumentu = CType(Seria_PW, CDNHeal.DefinicjaDokumentu)
                             Dok_PW.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_KntID= 1")
 
                             Dim Magazyn_PW As MagazynClass = JK_OPT_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol magazynu PW", False).ToString.Trim.Replace("'", "''") & "'")
