@@ -94,13 +94,12 @@ Partial Public Class Form1
 
             ' The aliased columns come first, and * repeats every source column. The raw Tsd_
             ' copies are hidden by the visibility rule further down.
-            Dim Tabela_Fiki As String = "  cast(round(Tsd_Wartosc ,4) as numeric(18,4))  as Cena, tsd_numerpelny as [Numer dok.], " &
+            Dim Kolumny_Partii As String = "  cast(round(Tsd_Wartosc ,4) as numeric(18,4))  as Cena, tsd_numerpelny as [Numer dok.], " &
                           " tsd_numerobcy as [Numer obcy], " &
                           " tsd_dataope as [z dnia], tsd_iloscdostepna as [Ilość], " &
                           " *"
             Dim napis = "dbo.JK_Dostepne_Dostawy2(" & DGV_Surowce.SelectedRows(0).Cells("DGV_Surowce_id").Value & "," & DGV_Surowce.SelectedRows(0).Cells("DGV_Surowce_magazynid").Value & ", 0 )"
-            Dim Przetwarzany_Ciąg_Tabela As DataTable = Module_JK_Tabele.Tabela_Select(Tabela_Fiki, napis)
-            DGV_Cechy.DataSource = Przetwarzany_Ciąg_Tabela
+            DGV_Cechy.DataSource = Module_JK_Tabele.Tabela_Select(Kolumny_Partii, napis)
             ' The loop starts at 1, so column 0 keeps its own header, visibility and style.
             For i = 1 To DGV_Cechy.ColumnCount - 1
                 Dim Naglowek As String = DGV_Cechy.Columns(i).DataPropertyName.Trim.ToUpper
