@@ -114,13 +114,12 @@ Partial Public Class Form1
 
                                             Form_Status_Dodaj_Opis("      dodaję pozycję: KOD: " & Pozycja_Rw.TowarKod & " z podziałem na partie dostaw...", False)
 
-                                            Dim Ilosc_Linia_PW_Wyrob As Object = Wiersz.Tag(3)
                                             Dim Ilosc_Sumaryczna_SE As Double = 0
                                             ' Each entry of Wiersz.Tag(3) is read as (0) delivery
                                             ' element ID, (1) quantity, (2) product ID. Only
                                             ' entries for this line's product with a positive
                                             ' quantity are applied.
-                                            For Each LOT_SE As Object In Ilosc_Linia_PW_Wyrob
+                                            For Each LOT_SE As Object In Wiersz.Tag(3)
                                                 If Pozycja_Rw.TowarID = LOT_SE(2) Then
                                                     If LOT_SE(1) > 0 Then
 
