@@ -231,7 +231,7 @@ Partial Public Class Form1
 
     Private Sub Button_Usun_Surowiec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Usun_Surowiec.Click
 
-        If JK_Komunikat(1, 20, "", "|" & "Czy potwierdzasz usunięcie pozycji z receptury?" & "||" & DGV_Surowce.SelectedRows(0).Cells("DGV_Surowce_Kod").Value & "|" & DGV_Surowce.SelectedRows(0).Cells("DGV_Surowce_Nazwa").Value, "Skasuj", 0, "Nie kasuj", 0, True, -1, Windows.Forms.DialogResult.OK, -1, "", 0) = Windows.Forms.DialogResult.OK Then
+        If JK_Komunikat(_Tlo.MEDIUM, _Ikona.PYTANIE, "", "|" & "Czy potwierdzasz usunięcie pozycji z receptury?" & "||" & DGV_Surowce.SelectedRows(0).Cells("DGV_Surowce_Kod").Value & "|" & DGV_Surowce.SelectedRows(0).Cells("DGV_Surowce_Nazwa").Value, "Skasuj", _Button_Ikona.OK, "Nie kasuj", _Button_Ikona.OK, True, -1, Windows.Forms.DialogResult.OK, -1, "", _Button_Ikona.OK) = Windows.Forms.DialogResult.OK Then
             Dim Row As DataGridViewRow = DGV_Surowce.SelectedRows(0)
             Dim Nowa_Tabela As DataTable = CType(DGV_UZ.SelectedRows(0).Tag(0), DataRow()).CopyToDataTable()
             ' Removal drops the selected _ROW_ID_ without renumbering. Ids may have gaps but stay

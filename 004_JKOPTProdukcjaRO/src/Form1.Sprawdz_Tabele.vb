@@ -179,7 +179,7 @@ Partial Public Class Form1
         If RadioButton_normalne.Checked = True Then
             ' The reset runs only when the prompt returns OK. Any other answer puts the selection
             ' back.
-            If JK_Komunikat(1, 20, "", "||Przełączenie listy spowoduje skasowanie zmian w recepturach!||Wszystkie receptury zostaną przywrócone do wartości domyślnych!", "Przełącz", 0, "Nie przełączaj", 0, True, -1, Windows.Forms.DialogResult.OK, -1, "", 0) = Windows.Forms.DialogResult.OK Then
+            If JK_Komunikat(_Tlo.MEDIUM, _Ikona.PYTANIE, "", "||Przełączenie listy spowoduje skasowanie zmian w recepturach!||Wszystkie receptury zostaną przywrócone do wartości domyślnych!", "Przełącz", _Button_Ikona.OK, "Nie przełączaj", _Button_Ikona.OK, True, -1, Windows.Forms.DialogResult.OK, -1, "", _Button_Ikona.OK) = Windows.Forms.DialogResult.OK Then
 
                 ' Multiplier 1 and extra amount 0 are the defaults restored with the recipes.
                 NumericUpDown_Wielokrotnosc.Value = 1
@@ -210,7 +210,7 @@ Partial Public Class Form1
     Private Sub RadioButton_stare_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton_stare.CheckedChanged
         If _load Then Exit Sub
         If RadioButton_stare.Checked = True Then
-            If JK_Komunikat(1, 20, "", "||Przełączenie listy spowoduje skasowanie zmian w recepturach!||Wszystkie receptury zostaną przywrócone do wartości domyślnych!", "Przełącz", 0, "Nie przełączaj", 0, True, -1, Windows.Forms.DialogResult.OK, -1, "", 0) = Windows.Forms.DialogResult.OK Then
+            If JK_Komunikat(_Tlo.MEDIUM, _Ikona.PYTANIE, "", "||Przełączenie listy spowoduje skasowanie zmian w recepturach!||Wszystkie receptury zostaną przywrócone do wartości domyślnych!", "Przełącz", _Button_Ikona.OK, "Nie przełączaj", _Button_Ikona.OK, True, -1, Windows.Forms.DialogResult.OK, -1, "", _Button_Ikona.OK) = Windows.Forms.DialogResult.OK Then
 
                 NumericUpDown_Wielokrotnosc.Value = 1
                 NumericUpDown_Wielokrotnosc_DOD.Value = 0
