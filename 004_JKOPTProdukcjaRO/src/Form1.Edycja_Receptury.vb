@@ -30,8 +30,8 @@ Partial Public Class Form1
     ''' zero.
     ''' </summary>
     Private Sub DGV_Surowce_Sorted(sender As Object, e As EventArgs) Handles DGV_Surowce.Sorted
-        For Each A In DGV_Surowce.Rows
-            DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_Wartosc").Value = Math.Round(IIf(DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_CenaZreki").Value > 0, DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_CenaZreki").Value, DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_Cena").Value) * IIf(DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_IloscZreki").Value > 0, DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_IloscZreki").Value, DirectCast(A, DataGridViewRow).Cells("DGV_Surowce_Ilosc").Value), 2, MidpointRounding.AwayFromZero)
+        For Each Wiersz As DataGridViewRow In DGV_Surowce.Rows
+            Wiersz.Cells("DGV_Surowce_Wartosc").Value = Math.Round(IIf(Wiersz.Cells("DGV_Surowce_CenaZreki").Value > 0, Wiersz.Cells("DGV_Surowce_CenaZreki").Value, Wiersz.Cells("DGV_Surowce_Cena").Value) * IIf(Wiersz.Cells("DGV_Surowce_IloscZreki").Value > 0, Wiersz.Cells("DGV_Surowce_IloscZreki").Value, Wiersz.Cells("DGV_Surowce_Ilosc").Value), 2, MidpointRounding.AwayFromZero)
         Next
     End Sub
 
