@@ -233,9 +233,9 @@ Partial Public Class Form1
             If DGV_UZ_SelectionChanged_Begin = True Then
                 ComboBox_Receptura.Items.Clear()
 
-                For Each Listi As String In DGV_UZ.SelectedRows(0).Tag(5)
+                For Each Nazwa_Receptury As String In DGV_UZ.SelectedRows(0).Tag(5)
 
-                    ComboBox_Receptura.Items.Add(Listi)
+                    ComboBox_Receptura.Items.Add(Nazwa_Receptury)
 
 
                 Next

@@ -49,7 +49,7 @@ Private Sub ComboBox_Receptura_SelectedIndexChanged(sender As System.Object, e A
     If DGV_UZ_SelectionChanged_Begin Then Exit Sub
 
 
-    Dim _dts11 As DataTable = Nothing
+    Dim _dt_surowce As DataTable = Nothing
     Dim TwrId As Integer = CInt(DGV_UZ.SelectedRows(0).Cells("DGV_UZ_TwrID").Value)
 
 
@@ -66,14 +66,14 @@ Private Sub ComboBox_Receptura_SelectedIndexChanged(sender As System.Object, e A
 
     For Each _row_Wyroby As DataRow In _dt.Rows
 
-        _dts11 = Tabela_Select( _
+        _dt_surowce = Tabela_Select( _
         Select_Surowce_Wyroby, _
         From_Surowce, _
         "(CDN.ProdSkladniki.PdS_PdRId = " & _row_Wyroby("PdR_PdRId") & ") AND " & _
         "(CDN.TwrCeny.TwC_TwCNumer = 1)")
 
         Dim _id As Integer = 0
-        For Each _row_surowce As DataRow In _dts11.Rows
+        For Each _row_surowce As DataRow In _dt_surowce.Rows
 
             ' Each recipe's components are numbered from 1 in the _ROW_ID_ column.
             _id = _id + 1
@@ -90,17 +90,17 @@ Private Sub ComboBox_Receptura_SelectedIndexChanged(sender As System.Object, e A
 
 
 
-    DGV_UZ.SelectedRows(0).Tag(0) = _dts11.Select ' dane o surowcach
+    DGV_UZ.SelectedRows(0).Tag(0) = _dt_surowce.Select ' dane o surowcach
 
 
-    Dim _dra0 As DataRow() = DGV_UZ.SelectedRows(0).Tag(0)
+    Dim _dr_surowce As DataRow() = DGV_UZ.SelectedRows(0).Tag(0)
 
     Dim _ml_wytw As Double = DGV_UZ.SelectedRows(0).Tag(7)
 
     ' The point is turned into a comma before the string is converted to Double, so the conversion
     ' expects a comma as the decimal separator. A recipe with no components takes the produced
     ' quantity instead, so its multiplier is 1.
-    Dim _sur_wytl As Double = If(_dra0.Length > 0, _dra0(0)("IloscSurowca"), _ml_wytw).ToString.Replace(".", ",")
+    Dim _sur_wytl As Double = If(_dr_surowce.Length > 0, _dr_surowce(0)("IloscSurowca"), _ml_wytw).ToString.Replace(".", ",")
     ' The multiplier is the produced quantity divided by the first component's quantity, rounded
     ' to 4 places. For example, 5 / 2 gives 2.5, and 0.00004 rounds to 0.
     Dim _mlrecmin As Double = Math.Round(_ml_wytw / _sur_wytl, 4)
