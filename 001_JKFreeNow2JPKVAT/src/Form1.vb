@@ -175,7 +175,7 @@ Public Class Form1
 
             Catch ex As Exception
                 JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
-                JK_Komunikat(0, 1, "Błąd", ex.Message, "", 0, "", 5, True, -1, DialogResult.OK)
+                JK_Komunikat(_Tlo.Normalne, _Ikona.Blad, "Błąd", ex.Message, "", _Button_Ikona.OK, "", _Button_Ikona.Brak, True, -1, DialogResult.OK)
                 Button_Zapisz.Text = "Rozpocznij import"
             End Try
 
@@ -239,7 +239,7 @@ Public Class Form1
 
             Catch ex As Exception
                 JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
-                JK_Komunikat(0, 1, "Błąd", ex.Message, "", 0, "", 5, True, -1, DialogResult.OK)
+                JK_Komunikat(_Tlo.Normalne, _Ikona.Blad, "Błąd", ex.Message, "", _Button_Ikona.OK, "", _Button_Ikona.Brak, True, -1, DialogResult.OK)
                 Button_Zapisz.Text = "Rozpocznij import"
             End Try
             JK_Bibliotekax_4.Module_JK_Progres.JK_Progres_Ukryj(JK_Progres)
