@@ -16,12 +16,12 @@ Module GenerujDokumenty
     ''' The flag is inverted. Marking happens only when the setting reads TAK, in any case. Any
     ''' other value, or an absent one, sets this to True and orders are left unmarked.
     ''' </summary>
-    Public _bez_oznaczania_pobranych_dokumentow As Boolean = IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Oznaczaj pobrane dokumenty", False).ToString.ToUpper = "TAK", False, True)
+    Public _bez_oznaczania_pobranych_dokumentow As Boolean = IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Oznaczaj pobrane dokumenty", False).ToUpper = "TAK", False, True)
     ''' <summary>
     ''' Also inverted. Only TAK adds the W_Optimie&lt;&gt;1 filter and the receipt-number limit to
     ''' the queries. Otherwise already transferred orders are read again.
     ''' </summary>
-    Public _bez_kontroli_pobranych_dokumentow As Boolean = IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Kontroluj czy był pobrany dokument", False).ToString.ToUpper = "TAK", False, True)
+    Public _bez_kontroli_pobranych_dokumentow As Boolean = IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Kontroluj czy był pobrany dokument", False).ToUpper = "TAK", False, True)
     ''' <summary>
     ''' Each entry is a String() of four parts: server, user, password and database name, in the
     ''' order the MySQL helpers take them.
@@ -31,7 +31,7 @@ Module GenerujDokumenty
     Public Tablica_Stanow As New ArrayList
     Public ilosc_dni_do_ro As Integer = 0
     Public _Do_RO As Boolean = False
-    Public _Do_Bufora As Boolean = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("PA/FA do bufora", False).ToString.ToUpper = "TAK"
+    Public _Do_Bufora As Boolean = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("PA/FA do bufora", False).ToUpper = "TAK"
     Public _Dokument_TypNB As Integer = 1
     Private Sub Ufiskalnij()
 
@@ -60,7 +60,7 @@ Module GenerujDokumenty
             Dim _table As String = "ps_order_detail od LEFT JOIN ps_orders o on o.id_order = od.id_order LEFT JOIN ps_order_history oh on oh.id_order = od.id_order LEFT JOIN ps_paragony par on par.id_order = od.id_order LEFT JOIN ps_product pro on pro.id_product = od.product_id"
             ' The lower date bound comes from the setting in yyyy-mm-dd form. Only orders in the
             ' configured states with at least one refunded unit qualify.
-            Dim _where As String = "oh.date_add >= '" & Tekst_MySQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Paragony od dnia (yyyy-mm-dd)", False).ToString.Trim) & "' AND oh.id_order_state  in (" & GenerujDokumenty.ps_orders_current_state & ") AND od.product_quantity_refunded > 0 " & IIf(_bez_kontroli_pobranych_dokumentow, "", " and od.W_Optimie<>1 ")
+            Dim _where As String = "oh.date_add >= '" & Tekst_MySQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Paragony od dnia (yyyy-mm-dd)", False).Trim) & "' AND oh.id_order_state  in (" & GenerujDokumenty.ps_orders_current_state & ") AND od.product_quantity_refunded > 0 " & IIf(_bez_kontroli_pobranych_dokumentow, "", " and od.W_Optimie<>1 ")
 
             Dim kontrolka As ToolStripControlHost
             ' The date picker must stay the last item of ToolStrip2; any other control there makes
@@ -75,7 +75,7 @@ Module GenerujDokumenty
             ' With checking on, the text "par.nr_paragonu DESC LIMIT n" goes in as the fourth
             ' argument, n being the test setting. With checking off, an empty string goes in and
             ' no limit is added.
-            _paragony_z_optima = Tabela_Select_MySQL(_column_select, _table, _where & " group by od.id_order, par.nr_paragonu", IIf(_bez_kontroli_pobranych_dokumentow, "", "par.nr_paragonu DESC LIMIT " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przy testach odczytaj ostatnie x zapisów", False).ToString), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
+            _paragony_z_optima = Tabela_Select_MySQL(_column_select, _table, _where & " group by od.id_order, par.nr_paragonu", IIf(_bez_kontroli_pobranych_dokumentow, "", "par.nr_paragonu DESC LIMIT " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przy testach odczytaj ostatnie x zapisów", False)), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
 
             Form1.TSL_Status.Text = "Importowanie paragonów z bazy " & elem_Tablica_Sklepow(3).ToString
             Form1.TS_Lewy.Refresh()
@@ -258,7 +258,7 @@ Module GenerujDokumenty
                         Tablica_Sklepow.Clear()
                         ' Only the Sklep01 entry is read; Format(_x, "00") gives "01".
                         For _x = 1 To 1
-                            Sklep_rejestr = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Sklep" & Format(_x, "00"), False).ToString
+                            Sklep_rejestr = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Sklep" & Format(_x, "00"), False)
                             Dim Tablica_Sklepow_parametr As String() = Sklep_rejestr.Split(";"c)
                             ' The entry must split into exactly four parts. A database name still
                             ' set to "nazwa bazy danych" skips the shop.
@@ -297,7 +297,7 @@ Module GenerujDokumenty
     ''' </summary>
     Private Sub Wysylaj_Stany_Zeruj(ByVal _Magazyn_id As Integer, ByVal czy_konfiguracja As Boolean, ByVal _magazyn As String)
         Tablica_Stanow.Clear()
-        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Stany Magazynowe", False).ToString
+        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Stany Magazynowe", False)
         Dim Tablica_Sklepow_parametr As String() = Sklep_rejestr.Split(";"c)
         If Tablica_Sklepow_parametr.Length = 4 Then If Not Tablica_Sklepow_parametr(3) = "nazwa bazy danych" Then Tablica_Stanow.Add(Tablica_Sklepow_parametr)
         JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("wczytano " & Tablica_Stanow.Count & " baz stanów magazynoweych", False)
@@ -328,7 +328,7 @@ Module GenerujDokumenty
             ' whatever its attributes, plus products whose attribute with the configured code is
             ' not TAK. A product can come back once per attribute row, and repeated updates write
             ' the same zero.
-            filtr = "(ISNULL ((SELECT ISNULL(TwI_Dostepne, 0) AS TwI_Dostepne FROM dbo.JK_Dostepne_MAG_TWR('" & Format(Now, "yyyy-MM-dd") & "', " & _Magazyn_id & ", CDN.Towary.Twr_TwrId) AS JK_Dostepne_MAG_TWR_1), 0) = 0) OR (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) <> N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToString.ToUpper.Trim) + "')"
+            filtr = "(ISNULL ((SELECT ISNULL(TwI_Dostepne, 0) AS TwI_Dostepne FROM dbo.JK_Dostepne_MAG_TWR('" & Format(Now, "yyyy-MM-dd") & "', " & _Magazyn_id & ", CDN.Towary.Twr_TwrId) AS JK_Dostepne_MAG_TWR_1), 0) = 0) OR (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) <> N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToUpper.Trim) + "')"
             Dim _Towary As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select(co, _Nazwa_tabeli, filtr, _Column_to_Order, False, 0)
             Dim _stany_magazynowe As DataTable = Nothing
             For Each element As DataRow In _Towary.Rows
@@ -366,7 +366,7 @@ Module GenerujDokumenty
     ''' </summary>
     Private Sub Wysylaj_Stany_Zeruj2(ByVal _Magazyn_id As Integer, ByVal czy_konfiguracja As Boolean, ByVal _magazyn As String)
         Tablica_Stanow.Clear()
-        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Sklep01", False).ToString
+        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Sklep01", False)
         Dim Tablica_Sklepow_parametr As String() = Sklep_rejestr.Split(";"c)
         If Tablica_Sklepow_parametr.Length = 4 Then If Not Tablica_Sklepow_parametr(3) = "nazwa bazy danych" Then Tablica_Stanow.Add(Tablica_Sklepow_parametr)
         JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("wczytano " & Tablica_Stanow.Count & " baz stanów magazynoweych", False)
@@ -393,7 +393,7 @@ Module GenerujDokumenty
             co = "CDN.Towary.Twr_Kod"
             _Nazwa_tabeli = "CDN.DefAtrybuty INNER JOIN CDN.TwrAtrybuty ON CDN.DefAtrybuty.DeA_DeAId = CDN.TwrAtrybuty.TwA_DeAId RIGHT OUTER JOIN CDN.Towary ON CDN.TwrAtrybuty.TwA_TwrId = CDN.Towary.Twr_TwrId"
             _Column_to_Order = "CDN.Towary.Twr_Kod "
-            filtr = "(ISNULL ((SELECT ISNULL(TwI_Dostepne, 0) AS TwI_Dostepne FROM dbo.JK_Dostepne_MAG_TWR('" & Format(Now, "yyyy-MM-dd") & "', " & _Magazyn_id & ", CDN.Towary.Twr_TwrId) AS JK_Dostepne_MAG_TWR_1), 0) = 0) OR (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) <> N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToString.ToUpper.Trim) + "')"
+            filtr = "(ISNULL ((SELECT ISNULL(TwI_Dostepne, 0) AS TwI_Dostepne FROM dbo.JK_Dostepne_MAG_TWR('" & Format(Now, "yyyy-MM-dd") & "', " & _Magazyn_id & ", CDN.Towary.Twr_TwrId) AS JK_Dostepne_MAG_TWR_1), 0) = 0) OR (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) <> N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToUpper.Trim) + "')"
             Dim _Towary As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select(co, _Nazwa_tabeli, filtr, _Column_to_Order, False, 0)
             Dim _stany_magazynowe As DataTable = Nothing
             For Each element As DataRow In _Towary.Rows
@@ -439,7 +439,7 @@ Module GenerujDokumenty
     ''' </summary>
     Private Sub Wysylaj_Stany(ByVal _Magazyn_id As Integer, ByVal czy_konfiguracja As Boolean, ByVal _magazyn As String)
         Tablica_Stanow.Clear()
-        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Stany Magazynowe", False).ToString
+        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Stany Magazynowe", False)
         Dim Tablica_Sklepow_parametr As String() = Sklep_rejestr.Split(";"c)
         If Tablica_Sklepow_parametr.Length = 4 Then If Not Tablica_Sklepow_parametr(3) = "nazwa bazy danych" Then Tablica_Stanow.Add(Tablica_Sklepow_parametr)
         JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("wczytano " & Tablica_Stanow.Count & " baz stanów magazynoweych", False)
@@ -470,7 +470,7 @@ Module GenerujDokumenty
             _Nazwa_tabeli = "CDN.DefAtrybuty INNER JOIN CDN.TwrAtrybuty ON CDN.DefAtrybuty.DeA_DeAId = CDN.TwrAtrybuty.TwA_DeAId RIGHT OUTER JOIN CDN.Towary ON CDN.TwrAtrybuty.TwA_TwrId = CDN.Towary.Twr_TwrId"
 
             _Column_to_Order = "CDN.Towary.Twr_Kod "
-            filtr = " (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) = N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToString.ToUpper.Trim) + "')"
+            filtr = " (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) = N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToUpper.Trim) + "')"
             Dim _Towary As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select(co, _Nazwa_tabeli, filtr, _Column_to_Order, czy_konfiguracja, 0)
             Dim _stany_magazynowe As DataTable = Nothing
             For Each element As DataRow In _Towary.Rows
@@ -510,7 +510,7 @@ Module GenerujDokumenty
     ''' </summary>
     Private Sub Wysylaj_Stany2(ByVal _Magazyn_id As Integer, ByVal czy_konfiguracja As Boolean, ByVal _magazyn As String)
         Tablica_Stanow.Clear()
-        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Sklep01", False).ToString
+        Dim Sklep_rejestr As String = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Sklep01", False)
         Dim Tablica_Sklepow_parametr As String() = Sklep_rejestr.Split(";"c)
         If Tablica_Sklepow_parametr.Length = 4 Then If Not Tablica_Sklepow_parametr(3) = "nazwa bazy danych" Then Tablica_Stanow.Add(Tablica_Sklepow_parametr)
         JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("wczytano " & Tablica_Stanow.Count & " baz stanów magazynoweych", False)
@@ -539,7 +539,7 @@ Module GenerujDokumenty
             _Nazwa_tabeli = "CDN.DefAtrybuty INNER JOIN CDN.TwrAtrybuty ON CDN.DefAtrybuty.DeA_DeAId = CDN.TwrAtrybuty.TwA_DeAId RIGHT OUTER JOIN CDN.Towary ON CDN.TwrAtrybuty.TwA_TwrId = CDN.Towary.Twr_TwrId"
 
             _Column_to_Order = "CDN.Towary.Twr_Kod "
-            filtr = " (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) = N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToString.ToUpper.Trim) + "')"
+            filtr = " (UPPER(ISNULL(CDN.TwrAtrybuty.TwA_WartoscTxt, N'')) = N'TAK') AND (CDN.DefAtrybuty.DeA_Kod = '" & Tekst_MSSQL(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Atrybut z wartością TAK oznaczający że należy wysyłać stan magazynowy", False).ToUpper.Trim) + "')"
             Dim _Towary As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select(co, _Nazwa_tabeli, filtr, _Column_to_Order, czy_konfiguracja, 0)
             Dim _stany_magazynowe As DataTable = Nothing
             For Each element As DataRow In _Towary.Rows
