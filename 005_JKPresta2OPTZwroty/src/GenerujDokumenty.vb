@@ -50,7 +50,7 @@ Module GenerujDokumenty
             Form1.TS_Lewy.Refresh()
             JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis(Form1.TSL_Status.Text, False)
 
-            Dim _paragony_z_optima As System.Data.DataTable = Nothing
+            Dim _paragony_ze_sklepu As System.Data.DataTable = Nothing
             ' Grouped by order (see the call below), so an order yields one row: the per-product
             ' detail rows and its history entries that pass the filter collapse, and the refund
             ' date is the latest of those entries.
@@ -75,16 +75,16 @@ Module GenerujDokumenty
             ' With checking on, the text "par.nr_paragonu DESC LIMIT n" goes in as the fourth
             ' argument, n being the test setting. With checking off, an empty string goes in and
             ' no limit is added.
-            _paragony_z_optima = Tabela_Select_MySQL(_column_select, _table, _where & " group by od.id_order, par.nr_paragonu", IIf(_bez_kontroli_pobranych_dokumentow, "", "par.nr_paragonu DESC LIMIT " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przy testach odczytaj ostatnie x zapisów", False)), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
+            _paragony_ze_sklepu = Tabela_Select_MySQL(_column_select, _table, _where & " group by od.id_order, par.nr_paragonu", IIf(_bez_kontroli_pobranych_dokumentow, "", "par.nr_paragonu DESC LIMIT " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przy testach odczytaj ostatnie x zapisów", False)), elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
 
             Form1.TSL_Status.Text = "Importowanie paragonów z bazy " & elem_Tablica_Sklepow(3).ToString
             Form1.TS_Lewy.Refresh()
             JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis(Form1.TSL_Status.Text, False)
 
-            Dim Ilosc_All As Integer = _paragony_z_optima.Rows.Count
+            Dim Ilosc_All As Integer = _paragony_ze_sklepu.Rows.Count
             Dim Ilosc_curr As Integer = 0
             If Ilosc_All > 0 Then
-                For Each elem As DataRow In _paragony_z_optima.Rows
+                For Each elem As DataRow In _paragony_ze_sklepu.Rows
                     My.Application.DoEvents()
                     ' Reset per row. Any failure below clears it, and then the session is neither
                     ' saved nor the order marked.
