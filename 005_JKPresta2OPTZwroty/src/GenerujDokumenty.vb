@@ -125,14 +125,11 @@ Module GenerujDokumenty
                             _dok_par.DataWys = elem("Data wykonania zwrotu")
                             _dok_par.DataDok = elem("Data wykonania zwrotu")
                             Dim _dodane_pozycje As New ArrayList
-                            Dim kolumny As String = _column_select_2
-                            Dim _tabela As String = _table
                             ' Neither the date bound nor the date picker applies here, so every
                             ' refunded line of the order is read.
                             Dim _gdzie As String = "od.id_order = " & elem("id_order") & "  AND oh.id_order_state  in (" & GenerujDokumenty.ps_orders_current_state & ") AND od.product_quantity_refunded > 0 " & IIf(_bez_kontroli_pobranych_dokumentow, "", " and od.W_Optimie<>1 ")
-                            Dim _grupuj_po As String = ""
                             Dim _paragon_pozycja_pamet As System.Data.DataTable
-                            _paragon_pozycja_pamet = Tabela_Select_MySQL(kolumny, _tabela, _gdzie, _grupuj_po, elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
+                            _paragon_pozycja_pamet = Tabela_Select_MySQL(_column_select_2, _table, _gdzie, "", elem_Tablica_Sklepow(0).ToString, elem_Tablica_Sklepow(1).ToString, elem_Tablica_Sklepow(2).ToString, elem_Tablica_Sklepow(3).ToString)
 
                             For Each elem_Poz_Par As DataRow In _paragon_pozycja_pamet.Rows
                                 For Each Elem_Poz As CDNHlmn.ElementHaMagClass In _dok_par.Elementy
