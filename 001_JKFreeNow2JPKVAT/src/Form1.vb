@@ -60,7 +60,7 @@ Public Class Form1
 
         If _Czy_Wersja_Demo Then JK_Komunikat(0, 0, "", "||Wersja DEMO eksportuje dokumenty od pierwszego dnia miesiąca do dziesiątego (01 do 10)!", "", 0, "", 5, True, -1, DialogResult.OK)
 
-        CSV_rozdzielane_znakiem = Rejestr_Odczytaj("CSV rozdzielane znakiem", False).ToString.Trim
+        CSV_rozdzielane_znakiem = Rejestr_Odczytaj("CSV rozdzielane znakiem", False).Trim
 
 
         ' The date handlers return early while _load is True, so the demo clamp only starts after
@@ -80,7 +80,7 @@ Public Class Form1
     Private Sub Button_Wczytaj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Wczytaj.Click
 
         ' Any setting other than "CSV", including an empty one, goes to the Excel reader.
-        If Rejestr_Odczytaj("Obsługa plików <CSV/XLS>", False).ToString.Trim.ToUpper = "CSV" Then
+        If Rejestr_Odczytaj("Obsługa plików <CSV/XLS>", False).Trim.ToUpper = "CSV" Then
             pom_TYP_PLIKU = "CSV"
             Wczytaj_PLIK()
 

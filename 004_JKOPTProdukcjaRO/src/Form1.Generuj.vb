@@ -75,7 +75,7 @@ Partial Public Class Form1
 
                                     Form_Status_Dodaj_Opis("Zakładam dokument RW...", False)
                                     'Dodanie naglowka dok mag
-                                    Dim Seria_RW As Object = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item("DDf_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol dokumentu RW", False).ToString.Trim.Replace("'", "''") & "'")
+                                    Dim Seria_RW As Object = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item("DDf_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol dokumentu RW", False).Trim.Replace("'", "''") & "'")
                                     Dok_RW = JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag").addnew
 
                                     Dok_RW.DataDok = Format(Now, "yyyy-MM-dd")
@@ -93,7 +93,7 @@ Partial Public Class Form1
                                     ' Bufor is changed only when the registry value is Tak
                                     ' (trimmed, case-insensitive); otherwise the document keeps
                                     ' its default.
-                                    If JK_Rejestry.Rejestr_Odczytaj("Czy wyciągać dokumenty z bufora <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" Then
+                                    If JK_Rejestry.Rejestr_Odczytaj("Czy wyciągać dokumenty z bufora <Tak/Nie>", False).Trim.ToUpper = "TAK" Then
                                         Dok_RW.Bufor = 0
                                     End If
 
@@ -238,7 +238,7 @@ Partial Public Class Form1
 
                             Form_Status_Dodaj_Opis("Zakładam dokument PW...", False)
 
-                            Dim Seria_PW As Object = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item("DDf_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol dokumentu PW", False).ToString.Trim.Replace("'", "''") & "'")
+                            Dim Seria_PW As Object = JK_OPT_Sesja.CreateObject("CDN.DefinicjeDokumentow").Item("DDf_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol dokumentu PW", False).Trim.Replace("'", "''") & "'")
                             Dok_PW = JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag").addnew
 
                             Dok_PW.DataDok = Format(Now, "yyyy-MM-dd")
@@ -249,9 +249,9 @@ Partial Public Class Form1
                             Numerator_PW.DefinicjaDokumentu = CType(Seria_PW, CDNHeal.DefinicjaDokumentu)
                             Dok_PW.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_KntID= 1")
 
-                            Dim Magazyn_PW As MagazynClass = JK_OPT_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol magazynu PW", False).ToString.Trim.Replace("'", "''") & "'")
+                            Dim Magazyn_PW As MagazynClass = JK_OPT_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol='" & JK_Rejestry.Rejestr_Odczytaj("Symbol magazynu PW", False).Trim.Replace("'", "''") & "'")
                             Dok_PW.MagazynZrodlowyID = Magazyn_PW.ID
-                            If JK_Rejestry.Rejestr_Odczytaj("Czy wyciągać dokumenty z bufora <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" Then
+                            If JK_Rejestry.Rejestr_Odczytaj("Czy wyciągać dokumenty z bufora <Tak/Nie>", False).Trim.ToUpper = "TAK" Then
                                 Dok_PW.Bufor = 0
                             End If
 
@@ -442,7 +442,7 @@ Partial Public Class Form1
                             ' The relation is created only when the registry value is Tak and the
                             ' order has an RW. The recordset carries a single ID column holding the
                             ' PW document ID, and is closed once the relation has it.
-                            If JK_Rejestry.Rejestr_Odczytaj("Wiązać dokumenty <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" AndAlso Dok_RW IsNot Nothing Then
+                            If JK_Rejestry.Rejestr_Odczytaj("Wiązać dokumenty <Tak/Nie>", False).Trim.ToUpper = "TAK" AndAlso Dok_RW IsNot Nothing Then
 
                                 Dim kon_Relacja_Rw_Pw As CDNHlmn.SerwisHaMag = JK_OPT_Sesja.CreateObject("CDN.SerwisHaMag")
                                 Dim Z_Rel As ADODB.Recordset = JK_OPT_Sesja.CreateObject("ADODB.Recordset")
@@ -495,7 +495,7 @@ Partial Public Class Form1
         ''Jeżeli nie ma błędów to odświeżam dane
         If _Bledy_Ostatni_Komunikat.Trim = "" Then
             '''Zamykam okno ze statusem jeżeli tak zaznaczono w rejestrach
-            If JK_Rejestry.Rejestr_Odczytaj("Czy zamykać automatycznie okno statusu jak nie ma błędów <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK" Then Form_Status_Zamknij_Okno()
+            If JK_Rejestry.Rejestr_Odczytaj("Czy zamykać automatycznie okno statusu jak nie ma błędów <Tak/Nie>", False).Trim.ToUpper = "TAK" Then Form_Status_Zamknij_Okno()
 
             ' This runs only when no error message was recorded. The multipliers reset to 1 and 0
             ' and the marked list is emptied before the data is reloaded.

@@ -92,7 +92,7 @@ Partial Public Class Form1
         ' The radio button handlers ignore changes until this point.
         _load = False
 
-        _Wartosci_Cech = Rejestr_Odczytaj("SQL wstawiający wartość do cechy PW <SQL # Kod_Cechy ^ SQL2 # Kod_Cechy2 ^ ...>", False).ToString.Trim
+        _Wartosci_Cech = Rejestr_Odczytaj("SQL wstawiający wartość do cechy PW <SQL # Kod_Cechy ^ SQL2 # Kod_Cechy2 ^ ...>", False).Trim
 
         ' Command() gives the command-line arguments; blank means none were passed.
         Parameters = Command()

@@ -33,10 +33,10 @@ Partial Public Class Form1
       End If
 
 
-      If JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów RO", False).ToString.Trim <> "" Then
+      If JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów RO", False).Trim <> "" Then
         ' The registry text goes into the query as it is, inside brackets, so its own OR terms
         ' stay local.
-        Warunek_UZ += " and (" + JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów RO", False).ToString.Trim + ") "
+        Warunek_UZ += " and (" + JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów RO", False).Trim + ") "
       End If
 
       If TextBox_UZ_Filtruj.Text.Trim <> "" Then
@@ -54,8 +54,8 @@ Partial Public Class Form1
 
 
       Dim Dane_UZ As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select("Tre_TreID, Trn_TrnID, CDN.TraElem.TrE_IloscJM, CDN.TraNag.TrN_NumerPelny, Twr_TwrId, '[' + Twr_Kod + '] ' as kod, '[' + Twr_EAN + '] ' as EAN, Twr_Nazwa as Nazwa", "CDN.TraElem INNER JOIN CDN.TraNag ON CDN.TraElem.TrE_TrNId = CDN.TraNag.TrN_TrNID INNER JOIN CDN.Towary ON CDN.TraElem.TrE_TwrId = CDN.Towary.Twr_TwrId", Warunek_UZ + " GROUP BY Tre_TreID, Trn_TrnID, TrN_NumerPelny, Twr_TwrId, Twr_Kod, Twr_EAN, Twr_Nazwa,TrE_IloscJM HAVING (COUNT(CDN.TraElem.TrE_TrEID) = 1)", "CDN.TraNag.TrN_NumerPelny", False, 0)
-      Dim Pokaz_KOD As Boolean = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Pokaż KOD <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK"
-      Dim Pokaz_EAN As Boolean = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Pokaż EAN <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK"
+      Dim Pokaz_KOD As Boolean = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Pokaż KOD <Tak/Nie>", False).Trim.ToUpper = "TAK"
+      Dim Pokaz_EAN As Boolean = JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Pokaż EAN <Tak/Nie>", False).Trim.ToUpper = "TAK"
 
 
       If RadioButton_UZ_BrakProduktuNaDzien.Checked = True Then

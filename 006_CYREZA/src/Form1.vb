@@ -14,7 +14,7 @@ Public Class Form1
         demo = JK_Bibliotekax_4.Module_JK_Licencja._Czy_Wersja_Demo
         ' The value counts as true only when it equals "TAK" after trimming and upper-casing;
         ' anything else is False.
-        GenerujDokumenty._Pokazuj_Status = If(Rejestr_Odczytaj("Pokazuj okno statusu zawsze, nie tylko przy błędach <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK", True, False)
+        GenerujDokumenty._Pokazuj_Status = If(Rejestr_Odczytaj("Pokazuj okno statusu zawsze, nie tylko przy błędach <Tak/Nie>", False).Trim.ToUpper = "TAK", True, False)
         Rejestr_Zapisz("Parametry2", JK_Kr(JK_Kr(Now.ToString & 12345, True, ""), True, ""), False)
         Me.Text = "Generuj RO do WZ [ver." & My.Application.Info.Version.ToString & "]" & IIf(demo, "  wersja demo", "")
         If Not Rejestr_Czy_jest("Interwal", False) Then
@@ -30,7 +30,7 @@ Public Class Form1
         If Not Rejestr_Czy_jest("Automatyczne generowanie", False) Then
             Rejestr_Zapisz("Automatyczne generowanie", "0", False)
         End If
-        GenerujDokumenty._Podmien_Operatora = If(Rejestr_Odczytaj("Podmien operatora na ostatnio modyfikującego - Tak, pozostaw operatora ustawionego w nakładce - Nie", False).ToString.Trim.ToUpper = "TAK", True, False)
+        GenerujDokumenty._Podmien_Operatora = If(Rejestr_Odczytaj("Podmien operatora na ostatnio modyfikującego - Tak, pozostaw operatora ustawionego w nakładce - Nie", False).Trim.ToUpper = "TAK", True, False)
         CheckBox_SprawdzajAutomatycznie.Checked = IIf(Rejestr_Odczytaj("Automatyczne generowanie", False) = 1, True, False)
         ' Until this point ValueChanged skipped its work, so loading the stored interval did not
         ' write it back.

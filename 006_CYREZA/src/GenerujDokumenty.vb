@@ -254,7 +254,7 @@ Module GenerujDokumenty
                         "" & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Przekształcaj dokumenty (Bufor): -1 Tak oraz NIE; 1 Tak; 0 NIE <-1/1/0>", False).ToString.Trim & ") AS CYREZA_1 " & _
                          "INNER JOIN CDN.TraNag ON CYREZA_1.TrnID = CDN.TraNag.TrN_TrNID " & _
                          "" & _
-                        IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów", False).ToString.Trim <> "", " where " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów", False).ToString.Trim, "")
+                        IIf(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów", False).Trim <> "", " where " & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Dodatkowy filtr SQL dokumentów", False).Trim, "")
 
 
             Dim _DTE As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader(_SQL_1)
