@@ -133,16 +133,18 @@ Public Class T006_CYREZA
         Assert.Contains("Brak towaru 6E" & Znacznik, _Status)
         Assert.Equal(0, WZ(_RO).Rows.Count)
         Assert.Equal({_RO}, Tabela_CYREZA("-1", "RO/6E/").Rows.Cast(Of DataRow).Select(Function(w) CInt(w(0))))
-        ' A receipt the aggregation counts as failed (its line released past its quantity) is such an error too.
+        ' A receipt the aggregation counts as failed (its line released past its quantity) is such an error too;
+        ' a good receipt after it in the same run still gets its WZ.
         Ustawienia("RO/6A/", "-1", "Nie", False)
         _Mag = Magazyn("6A")
-        _RO = RO("RO/6A/", 0, Gotowka(), {Towar("6A", _Mag, 10, 10, 100), _Mag, 2})
+        _RO = RO("RO/6A/1", 0, Gotowka(), {Towar("6A", _Mag, 10, 10, 100), _Mag, 2})
         Baza.SQL("CDN_Firma", "INSERT INTO CDN.TraSElem (TrS_TrEID, TrS_TrEIdWydania, TrS_Ilosc) SELECT TrE_TrEID, 999, 3 FROM CDN.TraElem WHERE TrE_TrNId = @p0", _RO)
+        Dim _Dobry As Integer = RO("RO/6A/2", 0, Gotowka(), {Towar("6A2", _Mag, 10, 10, 100), _Mag, 1})
         Z_Oknem(_Generuj)
         Assert.True(CYREZA.GenerujDokumenty.GenerujDokumenty_BLAD)
-        Assert.Contains("Błąd generowania dokumentu : RO/6A/" & Znacznik, _Status)
+        Assert.Contains("Błąd generowania dokumentu : RO/6A/1" & Znacznik, _Status)
         Assert.Contains("AgregujDokumenty2: błędów 1", _Status)
-        Assert.Equal(0, WZ(_RO).Rows.Count)
+        Assert.Equal({0, 1}, {WZ(_RO).Rows.Count, WZ(_Dobry).Rows.Count})
     End Sub
 
     <Fact>

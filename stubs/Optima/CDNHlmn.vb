@@ -567,11 +567,14 @@ Namespace CDNHlmn
         ''' <summary>
         ''' For each document of _Dokumenty (of type _Typ) makes a document of type _TypDocelowy in
         ''' warehouse _MagazynID with its lines there not yet released, written at the session's
-        ''' Save. Counts the documents made and those with nothing to release; _Komunikat gets the
-        ''' id of the last document that failed and is left as it is when all succeed.
+        ''' Save. _Sukcesy and _Bledy are set to this call's counts of the documents made and of those
+        ''' with nothing to release; _Komunikat gets the id of the last document that failed and is
+        ''' left as it is when all succeed.
         ''' </summary>
         Public Sub AgregujDokumenty2(ByVal _Typ As Integer, ByVal _Dokumenty As ADODB.Recordset, ByVal _MagazynID As Integer, ByVal _TypDocelowy As Integer,
                                      ByRef _Sukcesy As Integer, ByRef _Bledy As Integer, ByRef _Komunikat As Integer)
+            _Sukcesy = 0
+            _Bledy = 0
             For Each _ID As Integer In _Dokumenty.Identyfikatory
                 Dim _Zrodlo As DataTable = Sesja.Tabela("SELECT TrN_Bufor, TrN_PodId, TrN_PodNazwa1 FROM CDN.TraNag WHERE TrN_TrNID = @p0 AND TrN_TypDokumentu = @p1", _ID, _Typ)
                 Dim _Linie As DataRow() = Sesja.Tabela(DokumentHaMagClass.Linie & " WHERE TrE_TrNId = @p0 AND TrE_MagId = @p1 ORDER BY TrE_TrEID", _ID, _MagazynID).Select("Do_Wydania > 0")
